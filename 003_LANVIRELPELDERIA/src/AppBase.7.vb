@@ -59,7 +59,7 @@ Partial Public Class AppBase
         Public Class Collection
             Implements IXmlSerializable
 
-            Private ary As New PELDERIA.Logic.SerializableCollections.Dictionary(Of FormWindowState, WindowSizeConfig)
+            Private ary As New Logic.SerializableCollections.Dictionary(Of FormWindowState, WindowSizeConfig)
 
             ''' <summary>
             ''' Unlike the indexer, this checks without creating an entry, so it can tell saved

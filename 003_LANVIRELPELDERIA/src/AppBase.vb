@@ -1,4 +1,4 @@
-Imports LANVIREL.PELDERIA.Logic
+Imports Logic
 
 
 Partial Public Class AppBase

@@ -1,4 +1,4 @@
-Imports LANVIREL.Logic.FileSystem
+Imports Logic.FileSystem
 
 Public Class AppDlg
     Private ReportDialog_ResizeHandler As New Logic.UniqueEvents(Of EventArgs)()

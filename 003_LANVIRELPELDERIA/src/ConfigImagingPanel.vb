@@ -47,7 +47,7 @@ Public Class ConfigImagingPanel
 
     Private m_ReadOnly As Boolean = False
     <System.ComponentModel.DefaultValue(False)> _
-    Property [ReadOnly] As Boolean Implements IAppBase.ReadOnly, IReadOnly.ReadOnly
+    Property [ReadOnly] As Boolean Implements IReadOnly.ReadOnly
         Get
             Return m_ReadOnly
         End Get

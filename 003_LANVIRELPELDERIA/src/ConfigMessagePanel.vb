@@ -19,7 +19,7 @@ Public Class ConfigMessagePanel
     End Sub
 
     Property AppBase As AppBase Implements IAppBase.AppBase
-    Property [ReadOnly] As Boolean Implements IAppBase.ReadOnly, IReadOnly.ReadOnly
+    Property [ReadOnly] As Boolean Implements IReadOnly.ReadOnly
     ''' <summary>
     ''' Kept only as the label's text.
     ''' </summary>

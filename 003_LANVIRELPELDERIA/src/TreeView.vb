@@ -13,7 +13,7 @@ Partial Public Class TreeView
         MinimumSize = ms
     End Sub
 
-    Public ReadOnly Property AppDlg() As AppDlg Implements IAppBase.AppDlg
+    Public ReadOnly Property AppDlg() As AppDlg
         Get
             Return TryCast(ParentForm, AppDlg)
         End Get

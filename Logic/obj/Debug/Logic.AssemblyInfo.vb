@@ -15,7 +15,7 @@ Imports System.Reflection
 <Assembly: System.Reflection.AssemblyCompanyAttribute("Logic"),  _
  Assembly: System.Reflection.AssemblyConfigurationAttribute("Debug"),  _
  Assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0"),  _
- Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+b59ca7364c33c041d1594c1eb0361eecccbd70c9"),  _
+ Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+ccee1ed90b009a8e0fbe260a9640fdbf01e01b99"),  _
  Assembly: System.Reflection.AssemblyProductAttribute("Logic"),  _
  Assembly: System.Reflection.AssemblyTitleAttribute("Logic"),  _
  Assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")> 
