@@ -146,7 +146,7 @@ Partial Public Class AppBase
 
 
                                             Dim CommandList As New Text.StringBuilder
-                                            If Not String.IsNullOrWhiteSpace(Preset.ScanCmd) Then
+                                            If Not String.IsNullOrWhiteSpace(Preset.UserCmd) Then
                                                 Dim SR As New IO.StringReader(Preset.UserCmd)
                                                 Do While True
                                                     Dim CmdLine = SR.ReadLine
