@@ -1,7 +1,7 @@
 using System;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using Logic.CommandlineParser.Arguments;
+using static Logic.CommandlineParser.Arguments;
 using System.IO;
 using System.Collections.Generic;
 using System.Drawing;
