@@ -1,7 +1,0 @@
-Imports Xunit
-Public Class SmokeTests
-	<Fact>
-	Public Sub Runs()
-		Assert.True(True)
-	End Sub
-End Class
