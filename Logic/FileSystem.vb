@@ -450,7 +450,7 @@ Namespace Logic
 #End Region
 
 #Region "ExceptionLog"
-		''' <summary>A text file that exceptions are appended to, started afresh once it reaches its size cap.</summary>
+		''' <summary>Where the exception log file lies, and its size cap.</summary>
 		Public Class ExceptionLog
 			Public ReadOnly Property Path As Path
 			''' <summary>The size cap in bytes.</summary>
@@ -459,12 +459,6 @@ Namespace Logic
 			Public Sub New(ByVal path As Path, ByVal maxSize As Long)
 				Me.Path = path
 				Me.MaxSize = maxSize
-			End Sub
-
-			''' <summary>Appends the exception's text (see <see cref="[String].FromException"/>).</summary>
-			Public Sub Write(ByVal ex As Exception)
-				If Path.FileExists AndAlso MaxSize <= New IO.FileInfo(Path.ToString).Length Then Path.DeleteFile()
-				IO.File.AppendAllText(Path.ToString, [String].FromException(ex))
 			End Sub
 		End Class
 #End Region

@@ -1,4 +1,5 @@
 Imports Logic
+Imports Math = System.Math
 
 
 Partial Public Class AppBase
