@@ -29,6 +29,9 @@ Partial Public Class AppBase
                 Return ZipCompressionLv.Normal
             End Function
 
+            Public Sub New()
+            End Sub
+
             ''' <summary>
             ''' A Nothing source leaves the defaults. Blank extension strings are not copied and
             ''' stay Nothing.

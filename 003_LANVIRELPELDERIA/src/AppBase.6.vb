@@ -106,52 +106,52 @@ Partial Public Class AppBase
         Public Class Exportable
             Inherits ProtectedSerializable(Of ExportableConfigurations)
             Public Sub New()
-                d = New ExportableConfigurations
+                g = New ExportableConfigurations
             End Sub
             Public ReadOnly Property ArchiveTaskConfig As ArchiveTaskOptionConfig
                 Get
-                    Return d.ArchiveTaskConfig
+                    Return g.ArchiveTaskConfig
                 End Get
             End Property
             Public ReadOnly Property ArchiveTaskPresets As ArchiveTaskPreset.Collection
                 Get
-                    Return d.ArchiveTaskPresets
+                    Return g.ArchiveTaskPresets
                 End Get
             End Property
             Public Property DefaultCompressSetting As ArchiveOptionConfigCollection
                 Get
-                    Return d.DefaultCompressSetting
+                    Return g.DefaultCompressSetting
                 End Get
                 Set(value As ArchiveOptionConfigCollection)
-                    d.DefaultCompressSetting = value
+                    g.DefaultCompressSetting = value
                 End Set
             End Property
             Public ReadOnly Property EntryTaskPresets As EntryTaskPreset.Collection
                 Get
-                    Return d.EntryTaskPresets
+                    Return g.EntryTaskPresets
                 End Get
             End Property
             Public ReadOnly Property ImagingOption As ImagingOptionConfig
                 Get
-                    Return d.ImagingOption
+                    Return g.ImagingOption
                 End Get
             End Property
             Public Property IsDropFolderRecursiveLoad As Boolean
                 Get
-                    Return d.IsDropFolderRecursiveLoad
+                    Return g.IsDropFolderRecursiveLoad
                 End Get
                 Set(value As Boolean)
-                    d.IsDropFolderRecursiveLoad = value
+                    g.IsDropFolderRecursiveLoad = value
                 End Set
             End Property
             Public ReadOnly Property LastExportedPath As Path
                 Get
-                    Return d.LastExportedPath.ToString
+                    Return g.LastExportedPath.ToString
                 End Get
             End Property
             Public ReadOnly Property LastImportedPath As Path
                 Get
-                    Return d.LastImportedPath.ToString
+                    Return g.LastImportedPath.ToString
                 End Get
             End Property
             Public Class ExportableConfigurations
@@ -245,14 +245,14 @@ Partial Public Class AppBase
             Public Function ExportToXml(Optional ByVal Path As Path = Nothing) As Boolean
                 ' With no path given, the export goes to the last successful export location.
                 If Path Is Nothing OrElse Path.IsNullOrWhiteSpace Then
-                    Path = d.LastExportedPath
+                    Path = g.LastExportedPath
                 End If
                 Dim bResult As Boolean = False
                 Try
                     MyBase.ExportToXml(Path)
                     ' The remembered path is updated only after the export succeeds, so a failed
                     ' export keeps the previous location.
-                    d.LastExportedPath = Path.ToString
+                    g.LastExportedPath = Path.ToString
                     bResult = True
                 Catch ex As SerializeException
                     ' Serialization errors propagate to the caller. Any other exception is
@@ -264,7 +264,7 @@ Partial Public Class AppBase
             End Function
             Public Function ImportFromXml(Optional ByVal Path As Path = Nothing) As Boolean
                 If Path Is Nothing OrElse Path.IsNullOrWhiteSpace Then
-                    Path = d.LastImportedPath
+                    Path = g.LastImportedPath
                 End If
                 ' A missing file returns False before anything is read, leaving the current
                 ' settings and the remembered import path untouched.
@@ -274,7 +274,7 @@ Partial Public Class AppBase
                     MyBase.ImportFromXml(Path)
                     ' Recorded after the import call, so the path is stored on whatever
                     ' configuration object is in place once the import has finished.
-                    d.LastImportedPath = Path.ToString
+                    g.LastImportedPath = Path.ToString
                     bResult = True
                 Catch ex As SerializeException
                     Throw
@@ -282,8 +282,8 @@ Partial Public Class AppBase
                 End Try
                 ' If a failed import left no configuration object, defaults are restored so the
                 ' properties above do not dereference Nothing.
-                If Not bResult And d Is Nothing Then
-                    d = New ExportableConfigurations
+                If Not bResult And g Is Nothing Then
+                    g = New ExportableConfigurations
                 End If
                 Return bResult
             End Function
