@@ -201,7 +201,7 @@ Partial Public Class AppBase
                     ' ZipFile.CompressionLevel applies to entries added after it is set. So the
                     ' compress selection gets nLv, and the store selection added afterwards gets
                     ' no compression. Keep this order.
-                    zip.CompressionLevel = MyBase.BaseConfig.nLv
+                    zip.CompressionLevel = CType(MyBase.BaseConfig.nLv, CompressionLevel)
                     zip.AddSelectedFiles(MyBase.BaseConfig.SelectionCompress, SrcDir.ToString, "", True)
                     If (Not String.IsNullOrWhiteSpace(strStroge)) Then
                         zip.CompressionLevel = CompressionLevel.None

@@ -150,12 +150,12 @@ Partial Public Class AppBase
             Prc.WaitForExit()
             ' Codes not listed here, WARNING among them, leave the result OK and are only printed.
             Select Case Prc.ExitCode
-              Case EXITCODE.SUCCESS
-              Case EXITCODE.NO_FILES_ERROR, EXITCODE.OPEN_ERROR
+              Case RarProcess.EXITCODE.SUCCESS
+              Case RarProcess.EXITCODE.NO_FILES_ERROR, RarProcess.EXITCODE.OPEN_ERROR
                 ExitCode = RESULT.NO_FILE
-              Case EXITCODE.CRC_ERROR
+              Case RarProcess.EXITCODE.CRC_ERROR
                 ExitCode = RESULT.ARCHIVE_CRC_ERR
-              Case EXITCODE.USER_BREAK
+              Case RarProcess.EXITCODE.USER_BREAK
                 ExitCode = RESULT.USER_CANCEL
               Case Else
                 Debug.Print("{0}", Prc.ExitCode)

@@ -39,6 +39,16 @@ Partial Public Class CoverLoader
     Private LastLoadImage As New EntryImagePair.Collections.ArchivePathDictionary
     Private DrawImage As New DrawItem(Nothing)
 
+    ''' <summary>Draws the current image into the box, fitted with its aspect ratio kept.</summary>
+    Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
+        If Me.DrawImage Is Nothing OrElse Me.DrawImage.Inner Is Nothing Then Return
+        Dim img = Me.DrawImage.Inner
+        Dim box = Me.PictureBox1.ClientRectangle
+        Dim scale = Math.Min(box.Width / img.Width, box.Height / img.Height)
+        Dim w = CInt(img.Width * scale), h = CInt(img.Height * scale)
+        e.Graphics.DrawImage(img, box.X + (box.Width - w) \ 2, box.Y + (box.Height - h) \ 2, w, h)
+    End Sub
+
     Private Sub ArchiveItemEntrySelected(ByVal e As AppBase.ArchiveItemEntrySelectedArgs)
         ' The handler touches controls, so calls from other threads are re-run on the UI thread.
         If Me.InvokeRequired Then

@@ -824,7 +824,7 @@ Public Class FileListPanel : Implements IAppBase
                     paintPart = paintPart And Not DataGridViewPaintParts.SelectionBackground
                 End If
                 If (Not Me.lstFile.CurrentCell Is Nothing) AndAlso ((Not e.ColumnIndex = Me.lstFile.CurrentCell.ColumnIndex) And (Not Me.lstFile.Columns(Me.lstFile.CurrentCell.ColumnIndex).Frozen)) Then
-                    paintPart = paintPart And Not DataGridViewPaintParts.SelectionBorder
+                    paintPart = paintPart And Not DataGridViewPaintParts.Focus
                 End If
             Else
                 paintPart = paintPart And Not DataGridViewPaintParts.SelectionBackground
