@@ -142,7 +142,7 @@ namespace LANVIREL.PELDERIA
                 string[] aryEntries = null;
                 // A failed listing leaves ret as that result, and it becomes the exit code.
                 ret = (int)arch.GetEntryList(ref aryEntries, strArcPath);
-                if (ret == (int)AppBase.RESULT.SUCCESS)
+                if (ret == (int)AppBase.RESULT.OK)
                 {
                     var lstIntersection = Logic.FileSystem.Path.GetIntersectCollection(aryEntries, extImgSet);
                     // Cleared so that an archive with no image entries skips measurement and
@@ -164,7 +164,7 @@ namespace LANVIREL.PELDERIA
                             var ret2 = arch.Extract(ref s, strEntry, strArcPath);
                             switch (ret2)
                             {
-                                case AppBase.RESULT.SUCCESS:
+                                case AppBase.RESULT.OK:
                                     {
                                         var size = GetImageSizeFromStream(s);
                                         // An empty Size marks a failed decode or a non-positive
@@ -242,7 +242,7 @@ namespace LANVIREL.PELDERIA
                         {
                             // Entries were extracted but none decoded to a positive size, so the
                             // archive is reported as success without a limit check.
-                            ret = (int)AppBase.RESULT.SUCCESS;
+                            ret = (int)AppBase.RESULT.OK;
                         }
                     }
                 }
@@ -250,7 +250,7 @@ namespace LANVIREL.PELDERIA
 
             // Any ret other than success, including 1 from the limit check, is cast to RESULT to
             // look up its message.
-            Console.Out.WriteLine("(" + ret + ") " + RuntimeHelpers.GetObjectValue(Interaction.IIf(ret == (int)AppBase.RESULT.SUCCESS, "Target File", AppBase.ResultMessage((AppBase.RESULT)ret))));
+            Console.Out.WriteLine("(" + ret + ") " + RuntimeHelpers.GetObjectValue(Interaction.IIf(ret == (int)AppBase.RESULT.OK, "Target File", AppBase.ResultMessage((AppBase.RESULT)ret))));
             return ret;
         }
 
@@ -264,6 +264,7 @@ namespace LANVIREL.PELDERIA
             var size = default(Size);
             try
             {
+                s.Position = 0;
                 img = Image.FromStream(s);
                 if (0 < img.Width && 0 < img.Height)
                 {
