@@ -297,7 +297,7 @@ Public Class AppDlg
             Catch ex As Exception
                 Throw
             Finally
-                ReportDialog_LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
+                If AppBase IsNot Nothing Then ReportDialog_LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
             End Try
         End If
 
