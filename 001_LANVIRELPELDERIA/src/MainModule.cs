@@ -59,13 +59,13 @@ namespace LANVIREL.PELDERIA
                 {
                     switch (Mode)
                     {
-                        case var @case when @case == AppBase.PipeStarter.Mode.CommandListMode || @case == AppBase.PipeStarter.Mode.CommandListErrorlevelMode:
+                        case var @case when @case == AppBase.PipeStarter.Mode.ExecCommandList || @case == AppBase.PipeStarter.Mode.ScanCommandList:
                             {
                                 ExitCode = CmdListMode(Mode);
                                 break;
                             }
 
-                        case var case1 when case1 == AppBase.PipeStarter.Mode.Pipe || case1 == AppBase.PipeStarter.Mode.StdOutPipe:
+                        case var case1 when case1 == AppBase.PipeStarter.Mode.SizedBinary || case1 == AppBase.PipeStarter.Mode.UnicodeTextList:
                             {
                                 ExitCode = PipeMode(Mode);
                                 break;
@@ -146,7 +146,7 @@ namespace LANVIREL.PELDERIA
 
                             switch (Mode)
                             {
-                                case AppBase.PipeStarter.Mode.Pipe:
+                                case AppBase.PipeStarter.Mode.SizedBinary:
                                     {
                                         byte[] Bytes, lengthbyte;
 
@@ -168,7 +168,7 @@ namespace LANVIREL.PELDERIA
                                         }
                                     }
 
-                                case AppBase.PipeStarter.Mode.StdOutPipe:
+                                case AppBase.PipeStarter.Mode.UnicodeTextList:
                                     {
                                         using (var sr = new StreamReader(view, Encoding.Unicode))
                                         {
@@ -313,7 +313,7 @@ namespace LANVIREL.PELDERIA
                             pr.Start();
                             pr.BeginOutputReadLine();
                             pr.WaitForExit();
-                            if (Mode == AppBase.PipeStarter.Mode.CommandListErrorlevelMode)
+                            if (Mode == AppBase.PipeStarter.Mode.ScanCommandList)
                             {
                                 PrevExit = pr.ExitCode;
                                 // OR-ing keeps any nonzero bit from a failed command, e.g. exits 1
@@ -327,7 +327,7 @@ namespace LANVIREL.PELDERIA
                             // the OR of all exit codes seen. In the other mode PrevExit stays 0
                             // but the condition also requires errorlevel mode, so every command
                             // runs.
-                            if (Mode == AppBase.PipeStarter.Mode.CommandListErrorlevelMode & PrevExit == 0)
+                            if (Mode == AppBase.PipeStarter.Mode.ScanCommandList & PrevExit == 0)
                             {
                                 ExitCode = 0;
                                 break;
