@@ -128,7 +128,7 @@ Public Class SerializationTests
 
 	<Fact>
 	Public Sub NestedProtectedSerializable_RoundTrips()
-		Dim xml = Path.GetTempFileName()
+		Dim xml = IO.Path.GetTempFileName()
 		Dim inner As New Holder(Of Payload)(New Payload(New ZipSetting(9)))
 		inner.Data.Flags(DayOfWeek.Monday) = True
 		inner.Data.Flags(DayOfWeek.Friday) = Nothing
@@ -157,10 +157,10 @@ Public Class SerializationTests
 	<Fact>
 	Public Sub MissingOrBrokenFile_RaisesItsOwnErrorAndKeepsPayload()
 		Dim h As New Holder(Of OuterData)(New OuterData With {.Title = "kept"})
-		Dim missing = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
+		Dim missing = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
 		Assert.Throws(Of FileNotFoundException)(Sub() h.Import(missing))
 
-		Dim broken = Path.GetTempFileName()
+		Dim broken = IO.Path.GetTempFileName()
 		File.WriteAllText(broken, "<SerializationTests.OuterData><Title>")
 		Dim ex = Record.Exception(Sub() h.Import(broken))
 		File.Delete(broken)
@@ -171,7 +171,7 @@ Public Class SerializationTests
 
 	<Fact>
 	Public Sub TypeTheSerializerCannotHandle_RaisesSerializeExceptionAndLeavesFile()
-		Dim xml = Path.GetTempFileName()
+		Dim xml = IO.Path.GetTempFileName()
 		File.WriteAllText(xml, "<old/>")
 		Dim h As New Holder(Of NoContract)(New NoContract(1))
 		Assert.Throws(Of ProtectedSerializable.SerializeException)(Sub() h.Export(xml))
