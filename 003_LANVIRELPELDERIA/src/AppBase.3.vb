@@ -164,7 +164,8 @@ Partial Public Class AppBase
                                 If ArchiveTaskConfig.CreateOption.IsOriginalArcProtection And MacroParseString.Equals(SrcPath) Then '元ファイル保護が有効の場合
                                     Continue For
                                 End If
-                                Ret.Data.DeleteFiles.Add(MacroParseString.ToString)
+                                If Ret.Data.DeleteFiles Is Nothing Then Ret.Data.DeleteFiles = New Logic.FileSystem.Path.Collection
+                                Ret.Data.DeleteFiles.Add(MacroParseString.ToString) : Ret.Data.HasDelete = True
                             End If
                         Next
                     End If

@@ -186,6 +186,7 @@ Public Class FileListPanel : Implements IAppBase
                 itm.Row.Cells(Me.idxColDLastAccess).ValueType = GetType(Date)
                 itm.Row.Cells(Me.idxColDLWrited).ValueType = GetType(Date)
 
+                itm.ScanResult = (New AppBase.ArchiveItemScanArgs.PayloadData).FileInformationFlush(pathf)
                 Me.PresentScanResultToRow(itm)
             Catch ex As Exception
                 Throw
@@ -610,6 +611,7 @@ Public Class FileListPanel : Implements IAppBase
                 If del.ScanResult.DeleteFiles.Count <= 0 Then
                     del.ScanResult.DeleteFiles = Nothing
                 End If
+                Me.PresentScanResultToRow(del)
             Else
                 '選択項目すべての削除
                 For Each row As DataGridViewRow In Me.lstFile.SelectedRows
@@ -623,6 +625,7 @@ Public Class FileListPanel : Implements IAppBase
                     End If
                     If itm2 IsNot Nothing AndAlso itm2.ScanResult IsNot Nothing Then
                         itm2.ScanResult.DeleteFiles = Nothing
+                        Me.PresentScanResultToRow(itm2)
                     End If
                 Next
             End If
@@ -1208,8 +1211,8 @@ SubExit:
 
 #Region "子"
         ''' <summary>
-        ''' Key is the full path. Row links the item to its grid row, and ScanResult stays Nothing
-        ''' until the item is scanned or edited.
+        ''' Key is the full path. Row links the item to its grid row, and ScanResult holds the file
+        ''' information read when the row is added, replaced by the scan's result.
         ''' </summary>
         Public Row As DataGridViewRow = Nothing
         Public ScanResult As AppBase.ArchiveItemScanArgs.PayloadData = Nothing
