@@ -283,7 +283,7 @@ Partial Public Class AppBase
                                             AppBase.Echoing.Log.Echo("Compress", AppendLogArgs.LogType.Status)
 
 
-                                            If TempExtractPath.DirectoryExists And Preset.IsCompress Then
+                                            If TempExtractPath IsNot Nothing AndAlso TempExtractPath.DirectoryExists And Preset.IsCompress Then
 
 
                                                 Dim TempMirrorArchive As Path = CType(Args.Data.MirrorArchivePath, Path)
