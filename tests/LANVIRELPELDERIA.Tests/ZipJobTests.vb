@@ -158,6 +158,18 @@ Public Class ZipJobTests
 		Assert.Single(IO.Directory.GetFileSystemEntries(App.Config.Locations.WorkFolder.TemporaryDir.ToString()))
 	End Sub
 
+	<Fact>
+	Public Sub APresetThatDoesNotExtractRunsThroughWithoutWritingAMirror()
+		Dim src = MakeZip("books/book.zip", E("a.txt", Words))
+		AddPreset("mirror/%Name%").IsExtract = False
+		Dim item = Scan(src)(0)
+		item.Data.IsUserChecked = True
+		Assert.True(App.MainTask.ArchiveTask({item}.ToList().AsReadOnly()))
+		WaitWork()
+		Assert.Contains("Completed", Logs)
+		Assert.False(IO.File.Exists(item.Data.MirrorArchivePath))
+	End Sub
+
 	<Theory>
 	<InlineData(True, True)>
 	<InlineData(True, False)>
