@@ -32,7 +32,10 @@ Partial Public Class AppBase
                 End If
               Else
                 If Not isReadEnd Then
-                  If Not isPathLine Then
+                  If Not isPathLine AndAlso ret Is Nothing Then
+                    ' Without a list (IsNeedPass) a detail line has no entry to fill.
+                    isPathLine = True
+                  ElseIf Not isPathLine Then
                     Dim Last As EntryInfo = ret(ret.Count - 1)
                     Dim tempstr As String
                     ' Groups are: 1 unpacked size, 2 packed size, 3 ratio percent, 4
