@@ -483,7 +483,7 @@ Partial Public Class AppBase
                             Return
                         End If
 
-                        SamplingCount = Math.Min(ImageEx.Count, SamplingCount)
+                        SamplingCount = Math.Min(ImageEntriesCount, SamplingCount)
 
                         Dim IamgeSizes As New List(Of Double)
                         For i = 1 To SamplingCount
