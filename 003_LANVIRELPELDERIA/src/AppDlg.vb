@@ -58,8 +58,9 @@ Public Class AppDlg
         Next
         If String.IsNullOrWhiteSpace(ofd.FileName) Then
             ' The later existing folder wins, so the system drive root takes precedence over the
-            ' config folder when it exists.
-            For Each model In New Path() {AppBase.Config.Path.Parent, System.IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System))}
+            ' config folder when it exists. The separator keeps GetDirectoryRoot from throwing where
+            ' the System folder is empty (Mono), which gives the file system root there.
+            For Each model In New Path() {AppBase.Config.Path.Parent, System.IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System) & System.IO.Path.DirectorySeparatorChar)}
                 If model IsNot Nothing AndAlso model.DirectoryExists Then
                     ofd.InitialDirectory = model.ToString
                 End If
@@ -92,7 +93,7 @@ Public Class AppDlg
             End If
         Next
         If String.IsNullOrWhiteSpace(sfd.FileName) Then
-            For Each model In New Path() {AppBase.Config.Path.Parent, System.IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System))}
+            For Each model In New Path() {AppBase.Config.Path.Parent, System.IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System) & System.IO.Path.DirectorySeparatorChar)}
                 If Not model Is Nothing AndAlso model.DirectoryExists Then
                     sfd.InitialDirectory = model.ToString
                 End If
@@ -144,8 +145,9 @@ Public Class AppDlg
                     ' distance, so it is converted back here and clamped to Panel1MinSize. With
                     ' the designer layout, a LogSplit height of 351, the default splitter width of
                     ' 4 and a stored height of 140 give 351 - 4 - 140 = 207. Single-line mode uses
-                    ' the 38 minimum instead, giving 309.
-                    Me.LogSplit.SplitterDistance = Math.Max( _
+                    ' the 38 minimum instead, giving 309. A height never stored (zero) keeps the
+                    ' designer layout, as for the distances above.
+                    If 0 < .LogSplitDistance Or .IsLogSingleLineMode Then Me.LogSplit.SplitterDistance = Math.Max( _
                         Me.LogSplit.Panel1MinSize, _
                         Me.LogSplit.Height - Me.LogSplit.SplitterWidth - IIf(.IsLogSingleLineMode, Me.StretchEchoPanel1.MinimumSize.Height, .LogSplitDistance))
 

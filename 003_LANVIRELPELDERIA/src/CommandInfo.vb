@@ -80,11 +80,9 @@ Public Class CommandInfo
         ' % pairs with the next one, so "a%b%c" reads b as a key.
         For Each Match As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(cmd, "([^%]+)|%([^%]*?)%|%")
             If Not String.IsNullOrEmpty(Match.Groups(1).Value) Then
-                ' Whitespace-only runs are dropped, so "%_RarPath_% %_ArcPath_%" yields the two
-                ' quoted paths with no space between them.
-                If Not String.IsNullOrWhiteSpace(Match.Groups(1).Value) Then
-                    StringBuilder.Append(Match.Groups(1).Value)
-                End If
+                ' Runs are kept whole, spaces too, so "%_RarPath_% %_ArcPath_%" yields the two
+                ' quoted paths as two arguments.
+                StringBuilder.Append(Match.Groups(1).Value)
             ElseIf Match.Value = "%" Or Match.Value = "%%" Then
                 StringBuilder.Append("%")
             Else

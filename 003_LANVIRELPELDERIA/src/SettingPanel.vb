@@ -526,6 +526,9 @@ Public Class SettingPanel
                 Throw New ApplicationException
             End If
         End If
+        ' When the removed node was the last of its group, Mono clears the selection without raising
+        ' AfterSelect, which would leave the deleted preset on show and the buttons enabled.
+        TreeView_AfterSelectImpl(Nothing, Nothing)
     End Sub
 
     Private Sub PresetUp_Click(sender As Object, e As System.EventArgs) Handles ListUp.Click

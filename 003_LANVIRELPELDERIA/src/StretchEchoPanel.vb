@@ -145,8 +145,9 @@ Partial Public Class StretchEchoPanel
 
             LogDataSet1.LogTable.AddLogTableRow(System.DateTime.Now, e.t.ToString, e.Log)
 
-            ' The current column is kept while the current cell moves to the new last row.
-            If 0 <= PriorScrolledColumn Then
+            ' The current column is kept while the current cell moves to the new last row. A row
+            ' of a filtered-out type may leave the grid empty, with no row to move to.
+            If 0 <= PriorScrolledColumn AndAlso 0 < Log.Rows.Count Then
                 Log.CurrentCell = Log(PriorScrolledColumn, Log.Rows.Count - 1)
                 Logic.DataGridViewUtility.ScrollTo(Log.Rows(Log.Rows.Count - 1))
             End If
@@ -207,11 +208,12 @@ Partial Public Class StretchEchoPanel
     Private Function LogDisplayedColumnIndex() As List(Of Integer)
         Dim s As New List(Of Integer)
         If Log IsNot Nothing Then
-            Dim col As DataGridViewColumn = Log.Columns.GetFirstColumn(DataGridViewElementStates.Displayed)
-            While col IsNot Nothing
-                s.Add(col.Index)
-                col = Log.Columns.GetNextColumn(col, DataGridViewElementStates.Displayed, DataGridViewElementStates.None)
-            End While
+            ' GetFirstColumn and GetNextColumn always return Nothing on Mono, so the columns are
+            ' gathered and put in display order here.
+            For Each col As DataGridViewColumn In Log.Columns
+                If col.Visible AndAlso col.Displayed Then s.Add(col.Index)
+            Next
+            s.Sort(Function(a, b) Log.Columns(a).DisplayIndex - Log.Columns(b).DisplayIndex)
         End If
         Return s
     End Function
@@ -258,12 +260,13 @@ Partial Public Class StretchEchoPanel
                 '最後にインポートしたファイル
                 'プロジェクトルート
                 'パスが記録される有名なディレクトリ
+                ' The separator keeps GetDirectoryRoot from throwing where the System folder is empty (Mono).
                 Dim pathroots As Logic.FileSystem.Path() = { _
                     New Logic.FileSystem.Path(Me.AppBase.Config.Locations.LastLogPath).Parent, _
                     Me.AppBase.Config.ExportableGroup.LastExportedPath.Parent, _
                     Me.AppBase.Config.ExportableGroup.LastImportedPath.Parent, _
                     Me.AppBase.Config.Path.Parent, _
-                    CType(IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System)), Logic.FileSystem.Path)}
+                    CType(IO.Directory.GetDirectoryRoot(Environment.GetFolderPath(Environment.SpecialFolder.System) & IO.Path.DirectorySeparatorChar), Logic.FileSystem.Path)}
 
                 ' The first candidate directory that exists is used, in the order listed above.
                 For Each pathroot As Logic.FileSystem.Path In pathroots
