@@ -93,7 +93,7 @@ Partial Class FileListPanel
         Me.lstFile.Location = New System.Drawing.Point(0, 0)
         Me.lstFile.Name = "lstFile"
         Me.lstFile.RowHeadersVisible = False
-        Me.lstFile.RowTemplate.Height = 17
+        Me.lstFile.RowTemplate.Height = 18
         Me.lstFile.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.lstFile.Size = New System.Drawing.Size(605, 150)
         Me.lstFile.TabIndex = 1

@@ -144,7 +144,7 @@ Partial Class StretchEchoPanel
         Me.Log.ReadOnly = True
         Me.Log.RowHeadersVisible = False
         Me.Log.RowTemplate.DefaultCellStyle.BackColor = System.Drawing.SystemColors.Control
-        Me.Log.RowTemplate.Height = 15
+        Me.Log.RowTemplate.Height = 18
         Me.Log.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.Log.Size = New System.Drawing.Size(556, 131)
         Me.Log.TabIndex = 4
