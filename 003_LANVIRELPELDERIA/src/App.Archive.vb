@@ -159,7 +159,7 @@ Partial Public Class AppBase
 
                                                     Dim Starter As New CommandInfo(AppBase)
                                                     Starter.ArcPath = Args.Path.ToString
-                                                    Starter.ExtractDir = TempExtractPath.ToString
+                                                    If TempExtractPath IsNot Nothing Then Starter.ExtractDir = TempExtractPath.ToString
 
                                                     Dim Parsed = Starter.Parse(CmdLine)
 

@@ -282,7 +282,7 @@ Public Class AppDlg
 
     Private Sub LogSplit_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogSplit.Resize
         Dim workareaHeight As Integer = MainSplit.Size.Height - MainSplit.SplitterWidth - MainSplit.SplitterDistance
-        If workareaHeight < StretchEchoPanel1.Height + lstFile.Height + LogSplit.SplitterWidth Then
+        If m_IsShown AndAlso workareaHeight < StretchEchoPanel1.Height + lstFile.Height + LogSplit.SplitterWidth Then
             ' The forced shrink happens when the file list, splitter and log no longer fit in
             ' MainSplit's lower area. It is not stored as the user's log height.
             ReportDialog_LogSplit_SplitterMovedHandler.Remove(AddressOf LogSplit_SplitterMovedImpl)
