@@ -111,8 +111,7 @@ Namespace Logic
 			''' <summary>True for a path, or a path string, that names the same place.</summary>
 			Public Overrides Function Equals(ByVal obj As Object) As Boolean
 				If TypeOf obj Is String Then Return Compare(m_Path, DirectCast(obj, String)) = 0
-				Dim other = TryCast(obj, PathBase)
-				Return other IsNot Nothing AndAlso Compare(m_Path, other.m_Path) = 0
+				Return Equals(TryCast(obj, PathBase))
 			End Function
 
 			Public Overloads Function Equals(ByVal other As PathBase) As Boolean
