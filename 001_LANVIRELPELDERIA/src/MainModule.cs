@@ -361,7 +361,8 @@ namespace LANVIREL.PELDERIA
                         mmf = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName", Encoding.Unicode.GetBytes(ReceiveOutput).Length);
                         using (MemoryMappedViewStream view = mmf.CreateViewStream())
                         {
-                            using (var sw = new StreamWriter(view, Encoding.Unicode))
+                            // No byte-order mark, so the text fills the map exactly as sized.
+                            using (var sw = new StreamWriter(view, new UnicodeEncoding(false, false)))
                                 sw.Write(ReceiveOutput);
                         }
                         // Same handshake as PipeMode: the write-complete mutex is owned while the

@@ -197,7 +197,7 @@ Partial Public Class AppBase
                                                     ' handle is removed by Windows.
                                                     MMF = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListModeMapName", System.Text.Encoding.Unicode.GetBytes(CmdList).Length)
                                                     Using Stream = MMF.CreateViewStream
-                                                        Using sw = New IO.StreamWriter(Stream, System.Text.Encoding.Unicode)
+                                                        Using sw = New IO.StreamWriter(Stream, New System.Text.UnicodeEncoding(False, False))
                                                             sw.Write(CmdList)
                                                         End Using
                                                     End Using
@@ -255,6 +255,7 @@ Partial Public Class AppBase
                                                             EventWaitHandle = Nothing
                                                         End If
                                                     Catch ex As Exception
+                                                        AppBase.Echoing.Log.Echo(ex.Message, AppendLogArgs.LogType.Log)
                                                     Finally
                                                         If WaitHandle IsNot Nothing Then
                                                             WaitHandle.Dispose()
@@ -267,6 +268,7 @@ Partial Public Class AppBase
                                                     ' There is no timeout here. Helper output is logged
                                                     ' only after the helper process has exited.
                                                     Exec.WaitForExit()
+                                                    Exec.Dispose()
                                                     For Each Row In OutputBuffer
                                                         AppBase.Echoing.Log.Echo(Row, AppendLogArgs.LogType.ConsoleOut)
                                                     Next
@@ -702,6 +704,10 @@ Partial Public Class AppBase
                     End If
 
                     Dim Arc As AppBase.ArchiveProcess = ArchSet.CreateProcess(AppBase, SenderIsStopRequested)
+                    If Arc Is Nothing Then
+                        AppBase.Echoing.TaskExitedEcho("Not Supported FileType " & Path)
+                        Return
+                    End If
                     ExitCode = Arc.GetEntryList(GetEntries, CType(Path, Logic.FileSystem.Path))
                     If ExitCode <> RESULT.OK Then
                         AppBase.Echoing.TaskExitedEcho("GetEntryList() Failed " & ResultMessage(ExitCode))

@@ -85,7 +85,7 @@ Partial Public Class AppBase
                     Dim IgnExt = (New Logic.FileSystem.Extention.Collection(_IgnoreExt)).ToArray, IgnorePar As String = Nothing
                     If (IgnExt IsNot Nothing) Then IgnorePar = "(" & ExtJoin(IgnExt, "name != *.", " AND ") & ")" 'Multi
                     Dim StoreExt = (New Logic.FileSystem.Extention.Collection(_StoreExt)).ToArray, StorePar As String = Nothing
-                    If (StorePar IsNot Nothing) Then StorePar = "(" & ExtJoin(StoreExt, "name != *.", " AND ") & ")" 'Multi
+                    If (StoreExt IsNot Nothing) Then StorePar = "(" & ExtJoin(StoreExt, "name != *.", " AND ") & ")" 'Multi
                     Dim ags As String = CStr((IgnorePar & IIf((IgnorePar Is Nothing) Or (StorePar Is Nothing), "", " AND ") & StorePar))
                     If String.IsNullOrWhiteSpace(ags) Then ags = "*"
                     Return ags
@@ -96,9 +96,11 @@ Partial Public Class AppBase
                     Dim IgnExt = (New Logic.FileSystem.Extention.Collection(_IgnoreExt)).ToArray, IgnorePar As String = Nothing
                     If (IgnExt IsNot Nothing) Then IgnorePar = "(" & ExtJoin(IgnExt, "name != *.", " AND ") & ")" 'Multi
                     Dim StoreExt = (New Logic.FileSystem.Extention.Collection(_StoreExt)).ToArray, StorePar As String = Nothing
-                    If (StorePar IsNot Nothing) Then StorePar = "(" & ExtJoin(StoreExt, "name = *.", " OR ") & ")" 'Multi
+                    If (StoreExt IsNot Nothing) Then StorePar = "(" & ExtJoin(StoreExt, "name = *.", " OR ") & ")" 'Multi
                     Dim ags As String = CStr((IgnorePar & IIf((IgnorePar Is Nothing) Or (StorePar Is Nothing), "", " AND ") & StorePar))
-                    If String.IsNullOrWhiteSpace(SelectionCompress) Then ags = "*"
+                    ' Without store extensions nothing is stored: the compress selection already takes
+                    ' every file, and adding one twice fails.
+                    If StorePar Is Nothing Then ags = Nothing
                     Return ags
                 End Get
             End Property

@@ -297,7 +297,7 @@ Partial Public Class AppBase
                             ' The command list is written in full before the helper process is
                             ' started, so it is complete whenever the helper opens the map.
                             Using s As IO.MemoryMappedFiles.MemoryMappedViewStream = SharingMemoryMappedFile.CreateViewStream
-                                Using sw As New StreamWriter(s, System.Text.Encoding.Unicode)
+                                Using sw As New StreamWriter(s, New System.Text.UnicodeEncoding(False, False))
                                     sw.Write(ScanCommand)
                                 End Using
                             End Using
@@ -359,6 +359,7 @@ Partial Public Class AppBase
                             Finally
                                 If MEventObj IsNot Nothing Then MEventObj.Dispose()
                                 If EventObj IsNot Nothing Then EventObj.Dispose()
+                                exit_code.Dispose()
                             End Try
                         Catch ex As Exception
                             Throw

@@ -85,7 +85,7 @@ Partial Public Class AppBase
                             ' by an exception mid-entry.
                             stream = Nothing
 
-                            If Me.AppBase IsNot Nothing Then Me.AppBase.Echoing.Progress.Echo(i, zipFile.Count)
+                            If Me.AppBase IsNot Nothing Then Me.AppBase.Echoing.Progress.Echo(i + 1, zipFile.Count)
 
                             ' Checked only between entries, so the current entry is always read in
                             ' full before a stop takes effect.
@@ -289,11 +289,8 @@ Partial Public Class AppBase
                             ' stay at their defaults.
                             If Not zipFile(i).IsDirectory Then
 
-                                ' CInt throws OverflowException for sizes above 2,147,483,647
-                                ' bytes. That exception is rethrown to the caller, not mapped to a
-                                ' result.
-                                entry.CompressedSize = CInt(zipFile(i).CompressedSize)
-                                entry.ExtractSize = CInt(zipFile(i).UncompressedSize)
+                                entry.CompressedSize = CLng(zipFile(i).CompressedSize)
+                                entry.ExtractSize = CLng(zipFile(i).UncompressedSize)
 
                                 ' ファイルのとき
                                 If 0 < entry.ExtractSize Then
@@ -430,7 +427,7 @@ Partial Public Class AppBase
             If src Is Nothing Then Exit Sub
             Me.SelectedType = src.SelectedType
             For Each key As ENUM_ARCHIVETYPE In src._Ext.Keys
-                Me._Ext(key) = DirectCast(src._Ext(key).Clone, ArchiveOptionConfig)
+                If src._Ext(key) IsNot Nothing Then Me._Ext(key) = DirectCast(src._Ext(key).Clone, ArchiveOptionConfig)
             Next
         End Sub
         Default Public Overloads ReadOnly Property Item(ByVal e As ENUM_ARCHIVETYPE) As AppBase.ArchiveOptionConfig

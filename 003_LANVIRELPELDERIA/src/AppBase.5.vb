@@ -276,7 +276,7 @@ Partial Public Class AppBase
       ''' <summary>問題なあったアイテム、情報の存在の有無に限らず、タスクに挙げたまま処理中のアイテムは含む</summary>
       ''' <remarks></remarks>
       Private m_Task As AppBase.PDTASK
-      Public FileSize As Integer
+      Public FileSize As Long
       Public DriveType As System.IO.DriveType
       Public CreationTime As DateTime
       Public LastAccessTime As DateTime
@@ -333,6 +333,7 @@ Partial Public Class AppBase
         Me.New()
         If src IsNot Nothing Then
           Me.m_Task = src.Task
+          Me.FileSize = src.FileSize
           Me.DriveType = src.DriveType
           Me.CreationTime = src.CreationTime
           Me.LastAccessTime = src.LastAccessTime
@@ -944,6 +945,9 @@ Partial Public Class AppBase
           End If
           b_suc = True
         Catch e As SerializeException
+          ' The defaults below are put in place before the error leaves.
+          Me.g = New Configuration.ApplicationConfigurations
+          Me.m_Path = AppBase.Locations.ConfigurationPath
           Throw
         Catch ex As Exception
         End Try

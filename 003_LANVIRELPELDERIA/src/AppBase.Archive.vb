@@ -39,10 +39,11 @@ Partial Public Class AppBase
                     Dim Last As EntryInfo = ret(ret.Count - 1)
                     Dim tempstr As String
                     ' Groups are: 1 unpacked size, 2 packed size, 3 ratio percent, 4
-                    ' day-month-year and time, then a non-digit attribute run, 5 hex CRC. For
+                    ' day-month-year and time, 5 hex CRC; a non-digit attribute run may stand
+                    ' before the date or after the time, or be missing. For
                     ' "30813437 22173802  72%  06-11-2012 11:22  ....A  e3851138" this gives
                     ' 30813437, 22173802, 0.72, 6 Nov 2012 11:22 and &HE3851138.
-                    Const REGEX_PATTERN_PY_OUT As String = "\s*(\d+)\s+(\d+)\s+(\d+)%\s+(\d+-\d+-\d+\s+\d+:\d+)\s*[^0-9 \t\r\n\v\f]+\s*([0-9a-f]+)"
+                    Const REGEX_PATTERN_PY_OUT As String = "\s*(\d+)\s+(\d+)\s+(\d+)%\s+(?:[^0-9\s]+\s*)?(\d+-\d+-\d+\s+\d+:\d+)\s+(?:[^0-9\s]+\s+)?([0-9a-f]+)"
                     ' Only the first match is used, and a line with no match leaves the entry's
                     ' fields as they were.
                     For Each m As Match In Text.RegularExpressions.Regex.Matches(outLine.Data, REGEX_PATTERN_PY_OUT, RegexOptions.IgnoreCase)
@@ -62,10 +63,8 @@ Partial Public Class AppBase
                       '784062276 67903743 17% A 07-09-2015 00:59 8fa70c06m3s30GB d512MB
                       '30813437 22173802  72%  06-11-2012 11:22  ....A        e3851138 m3 s5 d4096 b3 DeflateNote: The archive is password protected, but contains no encrypted files.
 
-                      Last.ExtractSize = CInt(m.Groups(1).ToString)
-                      ' Both sizes go through CInt, which throws OverflowException above
-                      ' 2,147,483,647.
-                      Last.CompressedSize = CInt(m.Groups(2).ToString)
+                      Last.ExtractSize = CLng(m.Groups(1).ToString)
+                      Last.CompressedSize = CLng(m.Groups(2).ToString)
                       Last.CompressionRatio = CDbl(m.Groups(3).ToString) / 100.0
                       ' Stays Nothing when neither day-first format parses the date text.
                       Last.ModifiedTime = Nothing

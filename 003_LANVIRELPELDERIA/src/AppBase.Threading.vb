@@ -88,7 +88,7 @@ Partial Public Class AppBase
             If FILECOPY_CANCELINTERVAL <= cancelIntervalCounter Then
               Thread.CurrentThread.Priority = ThreadPriority.Lowest
               Thread.CurrentThread.Join(0)
-              Thread.CurrentThread.Priority = ThreadPriority.Highest
+              Thread.CurrentThread.Priority = TemporaryPriority
               ' A stop request ends the copy with USER_CANCEL, and the partial destination is
               ' deleted below.
               If IsStopRequested IsNot Nothing AndAlso IsStopRequested.Invoke Then
@@ -103,13 +103,14 @@ Partial Public Class AppBase
             End If
           Loop
         Catch ex As Exception
-          ' The rethrow leaves after Finally, so the delete and the attribute copy below are not
-          ' reached.
+          ' The rethrow leaves after Finally, which removes the partial destination, so the
+          ' attribute copy below is not reached.
           ExitCode = RESULT.NO_FILE
           Throw
         Finally
           If writer IsNot Nothing Then writer.Close()
           If reader IsNot Nothing Then reader.Close()
+          If ExitCode = RESULT.NO_FILE AndAlso writer IsNot Nothing Then DestPath.DeleteFile()
           Thread.CurrentThread.Priority = CurrentPriority
         End Try
         '作成したファイルを破棄して終了

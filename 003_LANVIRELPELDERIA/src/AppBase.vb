@@ -52,9 +52,9 @@ Partial Public Class AppBase
 
 	Private Shared ReadOnly hashTaskFlagMsg As New Dictionary(Of PDTASK, String) From _
 	{
-	 {PDTASK.BIT_ERR_DIRNOTEXISTS, "ファイルが見つかりません"}, _
-	 {PDTASK.BIT_ERR_SCANCMD, "ディレクトリが見つかりません"}, _
-	 {PDTASK.BIT_HIDDEN_DIR, "スキャンコマンドの解析エラー、または置換できないキーワード"}, _
+	 {PDTASK.ERR_FILENOTEXISTS, "ファイルが見つかりません"}, _
+	 {PDTASK.ERR_DIRNOTEXISTS, "ディレクトリが見つかりません"}, _
+	 {PDTASK.ERR_INVALID_CMD, "スキャンコマンドの解析エラー、または置換できないキーワード"}, _
 	 {PDTASK.ERR_SCANCMD, "スキャンコマンドの実行エラー"}, _
 	 {PDTASK.ERR_SCANCMD_INVALIDEXIT, "スキャンコマンドの異常終了"}, _
 	 {PDTASK.FILTERED, "フィルター対象ファイル"}, _
@@ -122,9 +122,9 @@ Partial Public Class AppBase
 			''' <summary>エントリの更新日付(UTC)(取得できる場合)</summary>
 			Public ModifiedTime? As Date
 			''' <summary>圧縮サイズ [byte]</summary>
-			Public CompressedSize? As Int32
+			Public CompressedSize? As Int64
 			''' <summary>非圧縮サイズ [byte]</summary>
-			Public ExtractSize? As Int32
+			Public ExtractSize? As Int64
 			''' <summary>圧縮率 0以上のパーセント表記</summary>
 			Public CompressionRatio? As Double
 			''' <summary>CRC32 ※ZIPの場合これがない</summary>

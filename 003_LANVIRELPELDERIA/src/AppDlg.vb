@@ -294,7 +294,6 @@ Public Class AppDlg
                     - LogSplit.SplitterWidth _
                     - StretchEchoPanel1.MinimumSize.Height _
                 )
-                LogSplit.SplitterDistance = LogSplit.Panel1MinSize
                 LogSplit.ResumeLayout()
             Catch ex As Exception
                 Throw

@@ -273,7 +273,7 @@ Public Class ArchiveInfoPanel
                             Dim Icon As Bitmap = Logic.FileSystem.GetSystemIcon(Sfpath)
                             ' The icon is centred vertically. For example, a 17-pixel cell and a
                             ' 16-pixel icon give Fix(0.5) = 0 pixels of offset.
-                            e.Graphics.DrawImage(Icon, e.CellBounds.X + 2, e.CellBounds.Y + CInt(Fix((e.CellBounds.Height - Icon.Height) / 2)), Icon.Width, Icon.Height)
+                            If Icon IsNot Nothing Then e.Graphics.DrawImage(Icon, e.CellBounds.X + 2, e.CellBounds.Y + CInt(Fix((e.CellBounds.Height - Icon.Height) / 2)), Icon.Width, Icon.Height)
                         End If
 
                         PartsLess = PartsLess And Not DataGridViewPaintParts.Background
@@ -430,6 +430,7 @@ Public Class ArchiveInfoPanel
                 Return
             End If
             mProc.Start()
+            mProc.Dispose()
 
         Else
             mProc.StartInfo.CreateNoWindow = False
@@ -491,7 +492,8 @@ Public Class ArchiveInfoPanel
                     mmfSharePack = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFileMapName",
                                                               Encoding.Unicode.GetBytes(ListPath).Length)
                     Using mmfs As MemoryMappedViewStream = mmfSharePack.CreateViewStream
-                        Using sw As New StreamWriter(mmfs, Encoding.Unicode)
+                        ' No byte-order mark, so the text fills the map exactly as sized.
+                        Using sw As New StreamWriter(mmfs, New UnicodeEncoding(False, False))
                             sw.Write(ListPath)
                         End Using
                     End Using
@@ -542,6 +544,7 @@ Public Class ArchiveInfoPanel
                 If Not mmfSharePack Is Nothing Then
                     mmfSharePack.Dispose()
                 End If
+                mProc.Dispose()
             End Try
 
         End If

@@ -112,9 +112,7 @@ Public Class ConfigRootPanel
                         Me.AppBase.Config.Locations.WorkFolder.Path = WorkFolder.Text
                     Catch ex As Exception
                         MsgBox("フォルダの作成に失敗しました。")
-                        ' On failure the stored work folder is cleared, not restored to its
-                        ' earlier value.
-                        Me.AppBase.Config.Locations.WorkFolder.Path = Nothing
+                        ' On failure the stored work folder is kept, as on Cancel.
                     End Try
                 End If
             Else
@@ -150,6 +148,7 @@ Public Class ConfigRootPanel
             Me.AppBase.Config.ExportableGroup.DefaultCompressSetting = csd.CompressSetting
             DefaultConfigSetting.Text = csd.CompressSetting.SelectedExt.TextInformation()
         End If
+        csd.Dispose()
     End Sub
 
     ''' <summary>

@@ -272,7 +272,7 @@ Public Class FileListPanel : Implements IAppBase
             ' the Try block is skipped.
             If Object.Equals(item, Nothing) OrElse item.Row Is Nothing Then Return
             '予約列フォルダに応じた値設定
-            If item.ScanResult IsNot Nothing AndAlso item.ScanResult.IsDelete Or item.ScanResult.HasDelete Or item.ScanResult.IsUserCmd Then
+            If item.ScanResult IsNot Nothing AndAlso (item.ScanResult.IsDelete Or item.ScanResult.HasDelete Or item.ScanResult.IsUserCmd) Then
                 ' The plan checkbox is editable only when something is planned. Otherwise it is
                 ' read-only and empty.
                 item.Row.Cells(Me.idxColPlan).ReadOnly = False
@@ -309,7 +309,7 @@ Public Class FileListPanel : Implements IAppBase
                         '単一項目の場合 - このコードは無意味
                     End If
                     '結合する。
-                    item.Row.Cells(Me.idxColDeleteTarget).Value = String.Join(" , ", item.ScanResult.DeleteFiles)
+                    item.Row.Cells(Me.idxColDeleteTarget).Value = String.Join(" , ", delcaption)
                 Else
                     item.Row.Cells(Me.idxColDeleteTarget).Value = Nothing
                 End If
@@ -890,6 +890,7 @@ Public Class FileListPanel : Implements IAppBase
                                 Dim icoPoint As New Drawing.Point(e.CellBounds.X + 2, e.CellBounds.Y + CInt(Fix((e.CellBounds.Height - ico.Height) / 2)))
                                 ' 属性も設定して描画する
                                 e.Graphics.DrawImage(ico, New System.Drawing.Rectangle(icoPoint.X, icoPoint.Y, ico.Width, ico.Height), 0, 0, ico.Width, ico.Height, System.Drawing.GraphicsUnit.Pixel, clrAttribs)
+                                clrAttribs.Dispose()
                             End If
                         End If
 
@@ -936,6 +937,7 @@ Public Class FileListPanel : Implements IAppBase
                             Dim icoPoint As New Drawing.Point(e.CellBounds.X + 2, e.CellBounds.Y + CInt(Fix((e.CellBounds.Height - ico.Height) / 2)))
                             ' 属性も設定して描画する
                             e.Graphics.DrawImage(ico, New System.Drawing.Rectangle(icoPoint.X, icoPoint.Y, ico.Width, ico.Height), 0, 0, ico.Width, ico.Height, System.Drawing.GraphicsUnit.Pixel, clrAttribs)
+                            clrAttribs.Dispose()
                         End If
                         paintPart = paintPart And Not DataGridViewPaintParts.Background
                 End Select

@@ -103,8 +103,8 @@ Public Class NumericTextBox
         End Get
         Set(value As String)
             If value Is Nothing Then
-                m_RegistedValue = m_Minimum
-                m_Value = m_Minimum
+                m_RegistedValue = m_Minimum.GetValueOrDefault
+                m_Value = m_Minimum.GetValueOrDefault
                 InnerTextBox.Text = Nothing
                 Exit Property
             End If
@@ -185,7 +185,7 @@ Public Class NumericTextBox
     End Sub
 
     Private Sub InnerTextBox_Validated(ByVal sender As Object, e As EventArgs) Handles InnerTextBox.Validated
-        Value = TryParse()
+        Value = RoundRange(TryParse())
         RaiseEvent ValueValidated(Me, e)
     End Sub
 

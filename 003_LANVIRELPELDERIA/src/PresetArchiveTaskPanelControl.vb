@@ -18,7 +18,7 @@ Public Class PresetArchiveTaskPanelControl
             UserCmdInsertContextButton.Enabled = Not m_ReadOnly
             UserCmd.ReadOnly = m_ReadOnly
             IsCompress.Enabled = Not m_ReadOnly
-            CompressSettingClr.Enabled = Not m_ReadOnly
+            CompressSettingClr.Enabled = Not m_ReadOnly AndAlso m_CurrentPreset IsNot Nothing AndAlso m_CurrentPreset.CompressSetting IsNot Nothing
             CompressSettingButton.Enabled = Not m_ReadOnly
             RenamePolicyText.ReadOnly = m_ReadOnly
             RenamePolicyInsWord.Enabled = Not m_ReadOnly
@@ -177,10 +177,11 @@ Public Class PresetArchiveTaskPanelControl
     End Sub
 
     Private Sub CompressSettingClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompressSettingClr.Click
+        If CurrentPreset Is Nothing Then Exit Sub
         CurrentPreset.CompressSetting = Nothing
         CompressSettingClr.Enabled = False
         CompressSetting.Text = Nothing
-        If AppBase IsNot Nothing Then
+        If AppBase IsNot Nothing AndAlso AppBase.DefaultCompressSetting.SelectedExt IsNot Nothing Then
             CompressSetting.Text = "デフォルト設定 " & AppBase.DefaultCompressSetting.SelectedExt.TextInformation
         End If
     End Sub
@@ -199,6 +200,7 @@ Public Class PresetArchiveTaskPanelControl
             ' After OK the preset owns a setting, so Clr becomes usable.
             CompressSetting.Text = CurrentPreset.CompressSetting.SelectedExt.TextInformation
         End If
+        dialog.Dispose()
     End Sub
 
     Private Sub ScanCmdInsertContextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanCmdInsertContextButton.Click

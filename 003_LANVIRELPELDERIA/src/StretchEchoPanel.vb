@@ -306,9 +306,6 @@ Partial Public Class StretchEchoPanel
                         Me.AppBase.Config.Locations.LastLogPath = .FileName()
                     Catch ex As Exception
                         MsgBox("File Writing Failed")
-                        ' The user is told about the failure and the exception is still passed on
-                        ' to the caller.
-                        Throw
                     End Try
                 End If
             End With
