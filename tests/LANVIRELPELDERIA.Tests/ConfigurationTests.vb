@@ -58,6 +58,30 @@ Public Class ConfigurationTests
 	End Sub
 
 	<Fact>
+	Public Sub ALowerAreaTooSmallForFileListAndLogShrinksTheLog()
+		Dim file = TempXml()
+		Try
+			Assert.True(New AppBase(file).Config.ExportToXml(file))
+			Using dlg As New AppDlg(file)
+				dlg.Show()
+				Application.DoEvents()
+				Dim split = Function(name As String) DirectCast(dlg.Controls.Find(name, True).Single(), SplitContainer)
+				Dim main = split("MainSplit"), log = split("LogSplit")
+				' A tall log, then a lower area too small for it and the file list.
+				log.SplitterDistance = log.Height - log.SplitterWidth - 200
+				Application.DoEvents()
+				main.SplitterDistance = main.Height - main.SplitterWidth - 150
+				Application.DoEvents()
+				' The log goes down to its minimum and the file list keeps the rest.
+				Dim logMin = dlg.Controls.Find("StretchEchoPanel1", True).Single().MinimumSize.Height
+				Assert.Equal(150 - log.SplitterWidth - logMin, log.SplitterDistance)
+			End Using
+		Finally
+			IO.File.Delete(file)
+		End Try
+	End Sub
+
+	<Fact>
 	Public Sub ExportableGroupIsExportedAndImportedOnItsOwn()
 		Dim file = TempXml()
 		Try

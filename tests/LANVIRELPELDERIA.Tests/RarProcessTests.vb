@@ -119,4 +119,25 @@ Public Class RarProcessTests : Implements IDisposable
 		Assert.Equal(RESULT.ARCHIVE_LIB_NOT_FOUND, Rar.CompressDir(arc, Book))
 	End Sub
 
+	<Fact>
+	Public Sub ListingReadsDetailsWithTheAttributesBeforeTheDateOrMissingAndSizesOver2GB()
+		' A rar tool whose listing has the other detail layouts.
+		RarConfig.RarPath = IO.Path.Combine(Tmp, "rar")
+		IO.File.WriteAllText(RarConfig.RarPath, String.Join(vbLf, {"#!/bin/sh", "cat <<'END'", "-----",
+			" big.bin", "3000000000 2900000000  96%  21-07-2016 04:39  ....A  4c1a2a3b",
+			" a.txt", "48048006 33955200  70% A 18-08-2002 13:27  e0f982f5 m3 d256MB",
+			" b.txt", "21877784 15965027  72%  18-11-2012 03:00   5783da1f m3 s5 d4096 b3 Deflate", "-----", "END", ""}))
+		Diagnostics.Process.Start("chmod", "+x " & RarConfig.RarPath).WaitForExit()
+		Dim arc = IO.Path.Combine(Tmp, "big.rar")
+		IO.File.WriteAllText(arc, "")
+		Dim list As Archive.EntryInfo() = Nothing
+		' A detail line the reader fails on would leave the listing waiting for ever.
+		Dim listing = Task.Run(Function() Rar.GetEntryList(list, arc))
+		Assert.True(listing.Wait(30000))
+		Assert.Equal(RESULT.OK, listing.Result)
+		Assert.Equal({3000000000L, 2900000000L}, {list(0).ExtractSize.Value, list(0).CompressedSize.Value})
+		Assert.Equal({New Date(2016, 7, 21, 4, 39, 0), New Date(2002, 8, 18, 13, 27, 0), New Date(2012, 11, 18, 3, 0, 0)}, list.Select(Function(e) e.ModifiedTime.Value))
+		Assert.Equal({"4C1A2A3B", "E0F982F5", "5783DA1F"}, list.Select(Function(e) e.CrcHex8()))
+	End Sub
+
 End Class

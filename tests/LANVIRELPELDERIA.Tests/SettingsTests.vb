@@ -166,6 +166,48 @@ Public Class SettingsTests
 	End Sub
 
 	<Fact>
+	Public Sub ImagingNumbersAreKeptWithinTheirBounds()
+		Dim app = NewApp()
+		Using panel As New ConfigImagingPanel With {.AppBase = app}
+			Dim percent = DirectCast(M(panel, "PermitPercent"), NumericTextBox)
+			Dim typed = Sub(text As String)
+							DirectCast(M(percent, "InnerTextBox"), TextBox).Text = text
+							Run(percent, "InnerTextBox_Validated", Nothing, EventArgs.Empty)
+						End Sub
+			typed("500")
+			Assert.Equal({200L, 200L}, {percent.Value, app.ImagingConfig.PermitPercent})
+			typed("1")
+			Assert.Equal({3L, 3L}, {percent.Value, app.ImagingConfig.PermitPercent})
+		End Using
+		' Cleared text falls back to the minimum, zero when none is set.
+		Using box As New NumericTextBox With {.Value = 5}
+			box.Text = Nothing
+			Assert.Equal(0L, box.Value)
+		End Using
+	End Sub
+
+	<Fact>
+	Public Sub CompressSettingIsClearedOnlyFromAPresetThatHasItsOwn()
+		Dim app = NewApp()
+		Using panel As New PresetArchiveTaskPanelControl With {.AppBase = app}
+			Dim clr = DirectCast(M(panel, "CompressSettingClr"), Button)
+			panel.ReadOnly = False
+			Assert.False(clr.Enabled)
+			Run(panel, "CompressSettingClr_Click", Nothing, EventArgs.Empty)
+
+			Dim preset As New ArchiveTaskPreset("p", app.DefaultCompressSetting)
+			panel.CurrentPreset = preset
+			panel.ReadOnly = True
+			panel.ReadOnly = False
+			Assert.True(clr.Enabled)
+			Run(panel, "CompressSettingClr_Click", Nothing, EventArgs.Empty)
+			Assert.Null(preset.CompressSetting)
+			panel.ReadOnly = False
+			Assert.False(clr.Enabled)
+		End Using
+	End Sub
+
+	<Fact>
 	Public Sub LogFilterShowsOnlyCheckedTypesAndFollowsTheMenu()
 		Dim app = NewApp()
 		Using panel As New StretchEchoPanel

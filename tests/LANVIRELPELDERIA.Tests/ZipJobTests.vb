@@ -115,6 +115,13 @@ Public Class ZipJobTests
 			drop({P("drop"), top, P("drop", "notes.txt")})
 			Assert.Equal({top, deep}, listed())
 			Assert.Equal(CInt(New IO.FileInfo(top).Length), grid.Rows(0).Cells("colByteSize").Value)
+
+			' A file over 2 GB keeps its size.
+			Using big = IO.File.Create(P("big.zip"))
+				big.SetLength(3L << 30)
+			End Using
+			drop({P("big.zip")})
+			Assert.Equal(3L << 30, grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells("colPath").Value) = P("big.zip")).Cells("colByteSize").Value)
 		End Using
 	End Sub
 
@@ -135,10 +142,16 @@ Public Class ZipJobTests
 		Assert.Contains("crc check error (1 files error)", Logs)
 	End Sub
 
-	<Fact>
-	Public Sub ScanThenExecuteWritesTheMirrorZipWithTheSourceEntries()
-		Dim src = MakeZip("books/book.zip", Img("p1.png", 30, 40), E("sub/a.txt", Words))
-		AddPreset("mirror/%Name%").CompressSetting.Zip.nLv = Archive.ZipCompressionLv.BestCompress
+	<Theory>
+	<InlineData("txt")>
+	<InlineData(Nothing)>
+	Public Sub ScanThenExecuteWritesTheMirrorZipWithTheSourceEntries(storeExt As String)
+		Dim src = MakeZip("books/book.zip", Img("p1.png", 30, 40), E("sub/a.txt", Words), E("thumbs.db", Words))
+		With AddPreset("mirror/%Name%").CompressSetting.Zip
+			.nLv = Archive.ZipCompressionLv.BestCompress
+			.IgnoreExt = "db"
+			.StoreExt = storeExt
+		End With
 		Dim item = Scan(src)(0)
 		Assert.True(item.Data.IsUserCmd)
 		Assert.Equal("mirror", item.Data.PresetName)
@@ -150,9 +163,10 @@ Public Class ZipJobTests
 		Assert.Contains("Completed", Logs)
 		Using s = ZipFile.Read(src), m = ZipFile.Read(item.Data.MirrorArchivePath)
 			Dim names = Function(z As ZipFile) z.Entries.Where(Function(x) Not x.IsDirectory).Select(Function(x) x.FileName & ":" & x.Crc).OrderBy(Function(x) x)
-			Assert.Equal(names(s), names(m))
-			' Stored in the source, compressed by the preset's setting in the mirror.
-			Assert.True(m("sub/a.txt").CompressedSize < Words.Length)
+			' The ignored name is left out; stored in the source, the text is compressed by the
+			' preset's setting in the mirror unless its extension is one to store.
+			Assert.Equal(names(s).Where(Function(x) Not x.StartsWith("thumbs.db")), names(m))
+			Assert.Equal(storeExt Is Nothing, m("sub/a.txt").CompressedSize < Words.Length)
 		End Using
 		' Only the work folder's lock file is left in its temporary folder.
 		Assert.Single(IO.Directory.GetFileSystemEntries(App.Config.Locations.WorkFolder.TemporaryDir.ToString()))
