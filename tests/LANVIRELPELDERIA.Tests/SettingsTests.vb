@@ -237,6 +237,35 @@ Public Class SettingsTests
 	End Sub
 
 	<Fact>
+	Public Sub LogIsSavedToTheChosenFileAndAFailedWriteIsOnlyReported()
+		Dim app = NewApp()
+		Dim file = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".txt")
+		Using f As New Form, panel As New StretchEchoPanel
+			f.Controls.Add(panel)
+			f.Show()
+			Application.DoEvents()
+			panel.AppBase = app
+			app.Echoing.Log.Echo("one")
+			Dim save = Sub(path As String)
+						   Answer(Function(d) All(d).OfType(Of Button)().Any(Function(b) b.Text = "Save"),
+								  Sub(d)
+									  All(d).OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(".txt")).Text = path
+									  All(d).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+								  End Sub)
+						   Run(panel, "LogSave_Click", Nothing, EventArgs.Empty)
+					   End Sub
+			save(file)
+			Assert.EndsWith("Log one", IO.File.ReadAllText(file).Trim())
+			Assert.Equal(file, app.Config.Locations.LastLogPath)
+			' The failure is shown in a message box, and the remembered path stays.
+			Answer(Function(m) All(m).OfType(Of Button)().Any(Function(b) b.Text = "OK"), Sub(m) All(m).OfType(Of Button)().First().PerformClick())
+			save("/proc/log.txt")
+			Assert.Equal(file, app.Config.Locations.LastLogPath)
+		End Using
+		IO.File.Delete(file)
+	End Sub
+
+	<Fact>
 	Public Sub LogCopyTakesSelectedRowsInGridOrderWithoutHiddenColumns()
 		Dim app = NewApp()
 		Using f As New Form, panel As New StretchEchoPanel
