@@ -197,22 +197,23 @@ Partial Public Class AppBase
                 Dim strStroge As String = MyBase.BaseConfig.SelectionStore
 
                 Try
-                    Dim zip As New Ionic.Zip.ZipFile(Encoding.GetEncoding(0))
-                    ' ZipFile.CompressionLevel applies to entries added after it is set. So the
-                    ' compress selection gets nLv, and the store selection added afterwards gets
-                    ' no compression. Keep this order.
-                    zip.CompressionLevel = CType(MyBase.BaseConfig.nLv, CompressionLevel)
-                    zip.AddSelectedFiles(MyBase.BaseConfig.SelectionCompress, SrcDir.ToString, "", True)
-                    If (Not String.IsNullOrWhiteSpace(strStroge)) Then
-                        zip.CompressionLevel = CompressionLevel.None
-                        zip.AddSelectedFiles(strStroge, SrcDir.ToString, "", True)
-                    End If
+                    Using zip As New Ionic.Zip.ZipFile(Encoding.GetEncoding(0))
+                        ' ZipFile.CompressionLevel applies to entries added after it is set. So the
+                        ' compress selection gets nLv, and the store selection added afterwards gets
+                        ' no compression. Keep this order.
+                        zip.CompressionLevel = CType(MyBase.BaseConfig.nLv, CompressionLevel)
+                        zip.AddSelectedFiles(MyBase.BaseConfig.SelectionCompress, SrcDir.ToString, "", True)
+                        If (Not String.IsNullOrWhiteSpace(strStroge)) Then
+                            zip.CompressionLevel = CompressionLevel.None
+                            zip.AddSelectedFiles(strStroge, SrcDir.ToString, "", True)
+                        End If
 
-                    ' The counter needs the final entry count as its denominator, so it is created
-                    ' after both selections are added and before Save raises events.
-                    Me.CompressDirProgressCount = New CompressDirProgressCounter(zip.Count)
-                    AddHandler zip.SaveProgress, AddressOf CompressDirProgressEcho
-                    zip.Save(DestArcPath.ToString)
+                        ' The counter needs the final entry count as its denominator, so it is created
+                        ' after both selections are added and before Save raises events.
+                        Me.CompressDirProgressCount = New CompressDirProgressCounter(zip.Count)
+                        AddHandler zip.SaveProgress, AddressOf CompressDirProgressEcho
+                        zip.Save(DestArcPath.ToString)
+                    End Using
 
                 Catch ex As Exception
                     ' Any failure during add or save is logged rather than rethrown.
