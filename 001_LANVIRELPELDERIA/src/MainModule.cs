@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.IO.MemoryMappedFiles;
@@ -8,15 +9,14 @@ using System.Threading;
 using static Logic.Threading;
 using static Logic.String;
 using static Logic.CommandlineParser.Arguments;
-using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic;
 
 namespace LANVIREL.PELDERIA
 {
-    internal sealed class MainModule
+    internal static class MainModule
     {
 
-        static StringBuilder? ReceiveOutputList = new StringBuilder();
+        static StringBuilder ReceiveOutputList = new StringBuilder();
         public static void ConsoleOutListner(object o,DataReceivedEventArgs args)
         {
             if(!string.IsNullOrWhiteSpace(args.Data))
@@ -33,7 +33,7 @@ namespace LANVIREL.PELDERIA
         {
             AppBase.PipeStarter.Mode Mode = default;
 
-            Exception? Exception = null;
+            Exception Exception = null;
             int ExitCode = -113;
 
             try
@@ -59,13 +59,15 @@ namespace LANVIREL.PELDERIA
                 {
                     switch (Mode)
                     {
-                        case var @case when @case == AppBase.PipeStarter.Mode.ExecCommandList || @case == AppBase.PipeStarter.Mode.ScanCommandList:
+                        case AppBase.PipeStarter.Mode.ExecCommandList:
+                        case AppBase.PipeStarter.Mode.ScanCommandList:
                             {
                                 ExitCode = CmdListMode(Mode);
                                 break;
                             }
 
-                        case var case1 when case1 == AppBase.PipeStarter.Mode.SizedBinary || case1 == AppBase.PipeStarter.Mode.UnicodeTextList:
+                        case AppBase.PipeStarter.Mode.SizedBinary:
+                        case AppBase.PipeStarter.Mode.UnicodeTextList:
                             {
                                 ExitCode = PipeMode(Mode);
                                 break;
@@ -79,12 +81,9 @@ namespace LANVIREL.PELDERIA
                     }
                 }
             }
-            catch (Exception _e)
+            catch (Exception ex)
             {
-                ProjectData.SetProjectError(_e);
-                Exception ex = _e;
                 Exception = ex;
-                ProjectData.ClearProjectError();
             }
 
             if (Exception is object)
@@ -95,25 +94,22 @@ namespace LANVIREL.PELDERIA
 
                 string message = string.Format("Exception happened. Check error log.{0}{1}", Constants.vbCrLf, ErrorLogPath);
 
-                string builder = null;
+                string log = null;
 
                 try
                 {
-                    builder = FromException(Exception);
+                    log = FromException(Exception);
 
                     using (var sw = new StreamWriter(ErrorLogPath, false))
-                        sw.Write(FromException(Exception));
+                        sw.Write(log);
                 }
-                catch (Exception _e)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(_e);
-                    Exception ex = _e;
                     message = "Log Create Error.";
-                    if(!string.IsNullOrWhiteSpace(builder))
+                    if(!string.IsNullOrWhiteSpace(log))
                     {
-                        message += "\r\n" + builder;
+                        message += "\r\n" + log;
                     }
-                    ProjectData.ClearProjectError();
                 }
 
                 Console.WriteLine("Exception Happened.");
@@ -127,8 +123,6 @@ namespace LANVIREL.PELDERIA
 
         public static int PipeMode(AppBase.PipeStarter.Mode Mode)
         {
-            int ExitCode = 0;
-
             Mutex CompleteFlagMutex = null, CompleteCatchMutex = null;
 
             try
@@ -157,7 +151,7 @@ namespace LANVIREL.PELDERIA
                                         // the machine's byte order; the payload follows directly.
                                         // A negative length throws here and is swallowed by the
                                         // catch below.
-                                        Bytes = new byte[BitConverter.ToInt32(lengthbyte, 0) - 1 + 1];
+                                        Bytes = new byte[BitConverter.ToInt32(lengthbyte, 0)];
 
                                         view.Read(Bytes, 0, Bytes.Length);
                                         using (Stream stdout = Console.OpenStandardOutput())
@@ -196,11 +190,8 @@ namespace LANVIREL.PELDERIA
                         }
                     }
                 }
-                catch (Exception _e)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(_e);
-                    Exception ex = _e;
-                    ProjectData.ClearProjectError();
                 }
                 // Handshake: this process holds the read-complete flag mutex from before reading,
                 // and releases it only after the catch mutex appears. The parent can therefore
@@ -228,11 +219,8 @@ namespace LANVIREL.PELDERIA
                     CompleteCatchMutex = null;
                 }
             }
-            catch (Exception _e)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(_e);
-                Exception ex = _e;
-                ProjectData.ClearProjectError();
             }
             finally
             {
@@ -253,8 +241,10 @@ namespace LANVIREL.PELDERIA
             Mutex writecompletemutex = null, completecatchmutex = null;
             MemoryMappedFile mmf = null;
 
-            System.Collections.Generic.List<string> p_Cmdl = new();
+            List<string> p_Cmdl = new();
             //Read
+            // Reading the command list is mandatory: a failure propagates to Main, which writes
+            // an error log.
             try
             {
                 mmf = MemoryMappedFile.OpenExisting("PipeStarter_SharingMemoryMappedFile_CommandListModeMapName");
@@ -280,139 +270,117 @@ namespace LANVIREL.PELDERIA
                     }
                 }
             }
-            catch (Exception _e)
-            {
-                ProjectData.SetProjectError(_e);
-                // Reading the command list is mandatory: failure propagates to Main, which writes
-                // an error log.
-                throw;
-            }
             finally
             {
                 if (mmf is not null)
                     mmf.Dispose();
             }
-         
 
-
-            
+            try
+            {
+                CommandInfo CmdInfo = new CommandInfo();
+                int PrevExit = 0;
+                foreach (string cmd in p_Cmdl)
                 {
-                    try
+                    CommandInfo.ParseResult PResult = CmdInfo.Parse(cmd);
+                    Process pr = new Process();
+                    pr.StartInfo.FileName = PResult.Result.Process;
+                    pr.StartInfo.Arguments = PResult.Result.Arguments;
+                    pr.StartInfo.UseShellExecute = false;
+                    pr.StartInfo.RedirectStandardOutput = true;
+                    pr.OutputDataReceived += ConsoleOutListner;
+                    pr.Start();
+                    pr.BeginOutputReadLine();
+                    pr.WaitForExit();
+                    if (Mode == AppBase.PipeStarter.Mode.ScanCommandList)
                     {
-                        CommandInfo CmdInfo = new CommandInfo();
-                        int PrevExit = 0;
-                        foreach (string cmd in p_Cmdl)
-                        {
-                            CommandInfo.ParseResult PResult = CmdInfo.Parse(cmd);
-                            Process pr = new Process();
-                            pr.StartInfo.FileName = PResult.Result.Process;
-                            pr.StartInfo.Arguments = PResult.Result.Arguments;
-                            pr.StartInfo.UseShellExecute = false;
-                            pr.StartInfo.RedirectStandardOutput = true;
-                            pr.OutputDataReceived += ConsoleOutListner;
-                            pr.Start();
-                            pr.BeginOutputReadLine();
-                            pr.WaitForExit();
-                            if (Mode == AppBase.PipeStarter.Mode.ScanCommandList)
-                            {
-                                PrevExit = pr.ExitCode;
-                                // OR-ing keeps any nonzero bit from a failed command, e.g. exits 1
-                                // then 2 give 3.
-                                ExitCode |= pr.ExitCode;
-                            }
-
-                            pr.Dispose();
-                            // In errorlevel mode the list stops at the first command that exits
-                            // with 0, and the overall result becomes 0. Otherwise ExitCode holds
-                            // the OR of all exit codes seen. In the other mode PrevExit stays 0
-                            // but the condition also requires errorlevel mode, so every command
-                            // runs.
-                            if (Mode == AppBase.PipeStarter.Mode.ScanCommandList & PrevExit == 0)
-                            {
-                                ExitCode = 0;
-                                break;
-                            }
-                        }
-                    }
-                    catch (Exception ex)
-                    {
-                        ProjectData.SetProjectError(ex);
-                        var p_ex = ex;
-                        // A failure while starting or waiting on a command keeps an earlier
-                        // nonzero code and only otherwise reports -121.
-                        if (ExitCode == 0)
-                        {
-                            ExitCode = -121;
-                        }
-
-                        ProjectData.ClearProjectError();
+                        PrevExit = pr.ExitCode;
+                        // OR-ing keeps any nonzero bit from a failed command, e.g. exits 1
+                        // then 2 give 3.
+                        ExitCode |= pr.ExitCode;
                     }
 
-                    try
+                    pr.Dispose();
+                    // In scan mode the list stops at the first command that exits
+                    // with 0, and the overall result becomes 0. Otherwise ExitCode holds
+                    // the OR of all exit codes seen. In the other mode PrevExit stays 0
+                    // but the condition also requires scan mode, so every command
+                    // runs.
+                    if (Mode == AppBase.PipeStarter.Mode.ScanCommandList && PrevExit == 0)
                     {
-                        string ReceiveOutput = ReceiveOutputList.ToString();
-                        if (string.IsNullOrWhiteSpace(ReceiveOutput))
-                        {
-                            // CreateNew rejects a zero capacity, so an empty capture is replaced
-                            // by one NUL char, which is 2 bytes in UTF-16.
-                            ReceiveOutput = new string('\0', 1);
-                        }
-
-                        mmf = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName", Encoding.Unicode.GetBytes(ReceiveOutput).Length);
-                        using (MemoryMappedViewStream view = mmf.CreateViewStream())
-                        {
-                            // No byte-order mark, so the text fills the map exactly as sized.
-                            using (var sw = new StreamWriter(view, new UnicodeEncoding(false, false)))
-                                sw.Write(ReceiveOutput);
-                        }
-                        // Same handshake as PipeMode: the write-complete mutex is owned while the
-                        // buffer is filled and released only once the parent's catch mutex exists.
-                        // The mapping is kept open until the catch mutex is acquired, because a
-                        // CreateNew mapping disappears when its last handle closes.
-                        writecompletemutex = CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteFlagName");
-                        completecatchmutex = PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteCatchFlagName");
-                        if (completecatchmutex is object)
-                        {
-                            if (writecompletemutex is object)
-                            {
-                                writecompletemutex.ReleaseMutex();
-                                writecompletemutex.Dispose();
-
-                                writecompletemutex = null;
-                            }
-
-                            completecatchmutex.WaitOne();
-
-                            completecatchmutex.ReleaseMutex();
-                            completecatchmutex.Dispose();
-
-                            completecatchmutex = null;
-                        }
-
-
+                        ExitCode = 0;
+                        break;
                     }
-                    catch (Exception _e)
-                    {
-                        ProjectData.SetProjectError(_e);
-                        throw;
-                    }
-                    finally
-                    {
-                        if (writecompletemutex is object)
-                            writecompletemutex.Dispose();
-
-                        if (completecatchmutex is object)
-                            completecatchmutex.Dispose();
-
-                        if (mmf is not null)
-                        {
-                            mmf.Dispose();
-                        }
-                    }
-
-                    return ExitCode;
                 }
-            
+            }
+            catch (Exception)
+            {
+                // A failure while starting or waiting on a command keeps an earlier
+                // nonzero code and only otherwise reports -121.
+                if (ExitCode == 0)
+                {
+                    ExitCode = -121;
+                }
+            }
+
+            try
+            {
+                string ReceiveOutput = ReceiveOutputList.ToString();
+                if (string.IsNullOrWhiteSpace(ReceiveOutput))
+                {
+                    // CreateNew rejects a zero capacity, so an empty capture is replaced
+                    // by one NUL char, which is 2 bytes in UTF-16.
+                    ReceiveOutput = new string('\0', 1);
+                }
+
+                mmf = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName", Encoding.Unicode.GetBytes(ReceiveOutput).Length);
+                using (MemoryMappedViewStream view = mmf.CreateViewStream())
+                {
+                    // No byte-order mark, so the text fills the map exactly as sized.
+                    using (var sw = new StreamWriter(view, new UnicodeEncoding(false, false)))
+                        sw.Write(ReceiveOutput);
+                }
+                // Same handshake as PipeMode: the write-complete mutex is owned while the
+                // buffer is filled and released only once the parent's catch mutex exists.
+                // The mapping is kept open until the catch mutex is acquired, because a
+                // CreateNew mapping disappears when its last handle closes.
+                writecompletemutex = CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteFlagName");
+                completecatchmutex = PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteCatchFlagName");
+                if (completecatchmutex is object)
+                {
+                    if (writecompletemutex is object)
+                    {
+                        writecompletemutex.ReleaseMutex();
+                        writecompletemutex.Dispose();
+
+                        writecompletemutex = null;
+                    }
+
+                    completecatchmutex.WaitOne();
+
+                    completecatchmutex.ReleaseMutex();
+                    completecatchmutex.Dispose();
+
+                    completecatchmutex = null;
+                }
+
+
+            }
+            finally
+            {
+                if (writecompletemutex is object)
+                    writecompletemutex.Dispose();
+
+                if (completecatchmutex is object)
+                    completecatchmutex.Dispose();
+
+                if (mmf is not null)
+                {
+                    mmf.Dispose();
+                }
+            }
+
+            return ExitCode;
         }
     }
 }
