@@ -10,6 +10,7 @@ using static Logic.Threading;
 using static Logic.String;
 using static Logic.CommandlineParser.Arguments;
 using Microsoft.VisualBasic;
+using Names = LANVIREL.PELDERIA.AppBase.PipeStarter.SharingMemoryMappedFile;
 
 namespace LANVIREL.PELDERIA
 {
@@ -34,14 +35,14 @@ namespace LANVIREL.PELDERIA
             AppBase.PipeStarter.Mode Mode = default;
 
             Exception Exception = null;
-            int ExitCode = -113;
+            int ExitCode = (int)AppBase.RESULT.INVALID_BOOT_OPTION;
 
             try
             {
                 Parameter.Collection Params = new Parameter.Collection(AppBase.PipeStarter.ModeArgumentParameterSet, args);
                 int HitCount = 0;
                 // The mode whose argument code was seen the most times wins; ties keep the earlier
-                // enum value, and no hits at all yields -113.
+                // enum value, and no hits at all yields INVALID_BOOT_OPTION.
                 foreach (AppBase.PipeStarter.Mode m in Enum.GetValues(typeof(AppBase.PipeStarter.Mode)))
                 {
                     int _p = Params[AppBase.PipeStarter.ModeArgumentParams[m].Code].Exists;
@@ -53,7 +54,7 @@ namespace LANVIREL.PELDERIA
                 }
                 if (HitCount <= 0)
                 {
-                    ExitCode = -113;
+                    ExitCode = (int)AppBase.RESULT.INVALID_BOOT_OPTION;
                 }
                 else
                 {
@@ -75,7 +76,7 @@ namespace LANVIREL.PELDERIA
 
                         default:
                             {
-                                ExitCode = -113;
+                                ExitCode = (int)AppBase.RESULT.INVALID_BOOT_OPTION;
                                 break;
                             }
                     }
@@ -130,10 +131,10 @@ namespace LANVIREL.PELDERIA
 
                 // Taken before opening the map so that ownership already exists while reading; any
                 // read failure below is swallowed so the handshake still runs.
-                CompleteFlagMutex = CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFileReadCompleteFlagName");
+                CompleteFlagMutex = CreateOrWaitMutex(Names.ReadCompleteFlagName);
                 try
                 {
-                    using (MemoryMappedFile MemoryFile = MemoryMappedFile.OpenExisting("PipeStarter_SharingMemoryMappedFileMapName"))
+                    using (MemoryMappedFile MemoryFile = MemoryMappedFile.OpenExisting(Names.MapName))
                     {
                         using (MemoryMappedViewStream view = MemoryFile.CreateViewStream())
                         {
@@ -198,7 +199,7 @@ namespace LANVIREL.PELDERIA
                 // wait on the flag mutex to learn the output has been written. The catch mutex is
                 // then waited on so this process stays alive, and the shared data stays mapped,
                 // until the parent has caught the signal.
-                CompleteCatchMutex = PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFileReadCompleteCatchFlagName");
+                CompleteCatchMutex = PallingWaitMutexExist(Names.ReadCompleteCatchFlagName);
                 if (CompleteCatchMutex is object)
                 {
                     if (CompleteFlagMutex is object)
@@ -247,7 +248,7 @@ namespace LANVIREL.PELDERIA
             // an error log.
             try
             {
-                mmf = MemoryMappedFile.OpenExisting("PipeStarter_SharingMemoryMappedFile_CommandListModeMapName");
+                mmf = MemoryMappedFile.OpenExisting(Names.CommandListMapName);
                 using (MemoryMappedViewStream view = mmf.CreateViewStream())
                 {
                     using (var sr = new StreamReader(view, Encoding.Unicode))
@@ -316,10 +317,10 @@ namespace LANVIREL.PELDERIA
             catch (Exception)
             {
                 // A failure while starting or waiting on a command keeps an earlier
-                // nonzero code and only otherwise reports -121.
+                // nonzero code and only otherwise reports ARCHIVE_SCAN_PROCESS_ERR.
                 if (ExitCode == 0)
                 {
-                    ExitCode = -121;
+                    ExitCode = (int)AppBase.RESULT.ARCHIVE_SCAN_PROCESS_ERR;
                 }
             }
 
@@ -333,7 +334,7 @@ namespace LANVIREL.PELDERIA
                     ReceiveOutput = new string('\0', 1);
                 }
 
-                mmf = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName", Encoding.Unicode.GetBytes(ReceiveOutput).Length);
+                mmf = MemoryMappedFile.CreateNew(Names.CommandListConsoleBufferMapName, Encoding.Unicode.GetBytes(ReceiveOutput).Length);
                 using (MemoryMappedViewStream view = mmf.CreateViewStream())
                 {
                     // No byte-order mark, so the text fills the map exactly as sized.
@@ -344,8 +345,8 @@ namespace LANVIREL.PELDERIA
                 // buffer is filled and released only once the parent's catch mutex exists.
                 // The mapping is kept open until the catch mutex is acquired, because a
                 // CreateNew mapping disappears when its last handle closes.
-                writecompletemutex = CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteFlagName");
-                completecatchmutex = PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteCatchFlagName");
+                writecompletemutex = CreateOrWaitMutex(Names.CommandListConsoleBufferWriteCompleteFlagName);
+                completecatchmutex = PallingWaitMutexExist(Names.CommandListConsoleBufferWriteCompleteCatchFlagName);
                 if (completecatchmutex is object)
                 {
                     if (writecompletemutex is object)
