@@ -22,8 +22,8 @@ namespace Hameln.Tests
         static readonly MethodInfo HamelnMain = Assembly.Load("Hameln").GetType("LANVIREL.PELDERIA.MainModule", true).GetMethod("Main");
         static readonly string NL = Environment.NewLine;
 
-        static Task<int> Start(int mode) => Task.Factory.StartNew(
-            () => (int)HamelnMain.Invoke(null, new object[] { new[] { "-" + AppBase.PipeStarter.ModeArgumentParameterSet[mode].Code } }),
+        static Task<int> Start(AppBase.PipeStarter.Mode mode) => Task.Factory.StartNew(
+            () => (int)HamelnMain.Invoke(null, new object[] { new[] { "-" + AppBase.PipeStarter.ModeArgumentParams[mode].Code } }),
             TaskCreationOptions.LongRunning);
 
         static void Share(MemoryMappedFile map, string text)
@@ -32,7 +32,7 @@ namespace Hameln.Tests
         }
 
         /// <summary>The side of App.Archive.vb (-e) and AppBase.3.vb (-c).</summary>
-        static int RunList(int mode, List<string> output, params string[] cmds)
+        static int RunList(AppBase.PipeStarter.Mode mode, List<string> output, params string[] cmds)
         {
             string list = string.Join("", Array.ConvertAll(cmds, c => c + "\0" + NL));
             using (var mmf = MemoryMappedFile.CreateNew(Names.CommandListMapName, Encoding.Unicode.GetBytes(list).Length))
@@ -56,7 +56,7 @@ namespace Hameln.Tests
         public void ExecRunsEveryCommandAndSharesTheirOutput()
         {
             var output = new List<string>();
-            Assert.Equal(0, RunList(2, output, "/bin/echo first", "/bin/sh -c \"echo second; exit 5\""));
+            Assert.Equal(0, RunList(AppBase.PipeStarter.Mode.ExecCommandList, output, "/bin/echo first", "/bin/sh -c \"echo second; exit 5\""));
             Assert.Equal(new[] { "first", "second" }, output);
         }
 
@@ -65,7 +65,7 @@ namespace Hameln.Tests
         [InlineData(0, "false", "true", "/bin/sh -c \"exit 4\"")]
         public void ScanStopsAtFirstSuccessElseOrsExitCodes(int expected, params string[] cmds)
         {
-            Assert.Equal(expected, RunList(3, new List<string>(), cmds));
+            Assert.Equal(expected, RunList(AppBase.PipeStarter.Mode.ScanCommandList, new List<string>(), cmds));
         }
 
         /// <summary>The side of ArchiveInfoPanel.vb for -u.</summary>
@@ -81,7 +81,7 @@ namespace Hameln.Tests
                 Console.SetOut(captured);
                 try
                 {
-                    var pipe = Start((int)AppBase.PipeStarter.Mode.UnicodeTextList);
+                    var pipe = Start(AppBase.PipeStarter.Mode.UnicodeTextList);
                     Mutex sent = PallingWaitMutexExist(Names.ReadCompleteFlagName, 10, -1, () => pipe.IsCompleted);
                     Assert.NotNull(sent);
                     Mutex caught = CreateOrWaitMutex(Names.ReadCompleteCatchFlagName, -1);
