@@ -512,8 +512,8 @@ Partial Public Class AppBase
         Private Class ArchiveOptionType
             Public Shared ReadOnly FromType As New SortedDictionary(Of ENUM_ARCHIVETYPE, Type) From {{ENUM_ARCHIVETYPE.ZIP, GetType(Archive.ZipOptionConfig)}, _
                                                                                                      {ENUM_ARCHIVETYPE.RAR, GetType(Archive.RarOptionConfig)}}
-            Public Shared ReadOnly FromExtention As New SortedDictionary(Of Extention, ENUM_ARCHIVETYPE) From {{CType("zip", Extention), ENUM_ARCHIVETYPE.ZIP}, _
-                                                                                                                 {CType("rar", Extention), ENUM_ARCHIVETYPE.RAR}}
+            Public Shared ReadOnly FromExtention As New SortedDictionary(Of Extention, ENUM_ARCHIVETYPE) From {{CType(Archive.ZipOptionConfig.EXT, Extention), ENUM_ARCHIVETYPE.ZIP}, _
+                                                                                                                 {CType(Archive.RarOptionConfig.EXT, Extention), ENUM_ARCHIVETYPE.RAR}}
         End Class
 
 

@@ -185,8 +185,8 @@ Partial Public Class AppBase
 				Return RarCompressionLv.Normal
 			End Function
 			Private _nLv As RarCompressionLv = RarCompressionLv.Normal
-			Private _nRR As Int32 = 3
-			Private _nThread As Int32 = 2
+			Private _nRR As Int32 = RECOVERYRECORD_DEF
+			Private _nThread As Int32 = THREAD_DEF
 
 			Private _IgnoreExt As String = Nothing
 			Private _StoreExt As String = Nothing
@@ -230,7 +230,7 @@ Partial Public Class AppBase
 				End Get
 				Set(ByVal value As Int32)
 					' Clamped to 0..10. At 0 no recovery record switch is emitted.
-					Me._nRR = Math.Min(Math.Max(value, 0), RECOVERYRECORD_MAX)
+					Me._nRR = Math.Min(Math.Max(value, RECOVERYRECORD_MIN), RECOVERYRECORD_MAX)
 				End Set
 			End Property
 			Public Const THREAD_MAX As Int32 = 4
@@ -362,19 +362,19 @@ Partial Public Class AppBase
 						' 255 is a cancel. Any other code leaves the result OK.
 						Select Case p.ExitCode
 
-							Case 0
+							Case RarProcess.EXITCODE.SUCCESS
 								'OK
-							Case 10, 6
+							Case RarProcess.EXITCODE.NO_FILES_ERROR, RarProcess.EXITCODE.OPEN_ERROR
 								'書庫が存在しない
 								enRet = AppBase.RESULT.NO_FILE
-							Case 3
+							Case RarProcess.EXITCODE.CRC_ERROR
 								'パスワードがあってないと思う
 								If GetEntryListImplement.IsNeedPass(Path.ToString, Me.BaseConfig) = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH Then
 									enRet = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH
 								Else
 									enRet = AppBase.RESULT.ARCHIVE_CRC_ERR
 								End If
-							Case 255
+							Case RarProcess.EXITCODE.USER_BREAK
 								'ユーザーキャンセル
 								enRet = AppBase.RESULT.USER_CANCEL
 						End Select
@@ -423,19 +423,19 @@ Partial Public Class AppBase
 
 						Select Case p.ExitCode
 
-							Case 0
+							Case RarProcess.EXITCODE.SUCCESS
 								'OK
-							Case 10, 6
+							Case RarProcess.EXITCODE.NO_FILES_ERROR, RarProcess.EXITCODE.OPEN_ERROR
 								'書庫が存在しない
 								enRet = AppBase.RESULT.NO_FILE
-							Case 3
+							Case RarProcess.EXITCODE.CRC_ERROR
 								'パスワードがあってないと思う
 								If GetEntryListImplement.IsNeedPass(SrcArcPath.ToString, Me.BaseConfig) = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH Then
 									enRet = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH
 								Else
 									enRet = AppBase.RESULT.ARCHIVE_CRC_ERR
 								End If
-							Case 255
+							Case RarProcess.EXITCODE.USER_BREAK
 								'ユーザーキャンセル
 								enRet = AppBase.RESULT.USER_CANCEL
 						End Select
@@ -486,16 +486,16 @@ Partial Public Class AppBase
 						.WaitForExit()
 
 						Select Case .ExitCode
-							Case 10, 6
+							Case RarProcess.EXITCODE.NO_FILES_ERROR, RarProcess.EXITCODE.OPEN_ERROR
 								enRet = AppBase.RESULT.NO_FILE
-							Case 3
+							Case RarProcess.EXITCODE.CRC_ERROR
 								'パスワードがあってないと思う
 								If GetEntryListImplement.IsNeedPass(SrcArcPath.ToString, Me.BaseConfig) = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH Then
 									enRet = AppBase.RESULT.ARCHIVE_PASSWORD_MISSMATCH
 								Else
 									enRet = AppBase.RESULT.ARCHIVE_CRC_ERR
 								End If
-							Case 255
+							Case RarProcess.EXITCODE.USER_BREAK
 								enRet = AppBase.RESULT.USER_CANCEL
 
 						End Select
@@ -576,7 +576,7 @@ Partial Public Class AppBase
 						r.WaitForExit()
 
 						'結果チェック
-						If r.ExitCode <> 0 Then
+						If r.ExitCode <> RarProcess.EXITCODE.SUCCESS Then
 							enRet = AppBase.RESULT.ARCHIVE_COMPRESS_ERR
 							Throw New ApplicationException("rar compress err >> option is " & r.StartInfo.Arguments)
 						End If
