@@ -177,7 +177,7 @@ Partial Public Class AppBase
                 ''' mask is set after the presets have run.
                 ''' </summary>
                 Private Function DoEachScanIsCriticalError(ByVal srcArgs As ArchiveItemScanArgs, ByVal IsStopRequested As Logic.Threading.SignalHandler) As Boolean
-                    If (srcArgs.Data.Task And CType(1090, AppBase.PDTASK)) <> 0 Then Return False
+                    If (srcArgs.Data.Task And (AppBase.PDTASK.ERR_FILENOTEXISTS Or AppBase.PDTASK.FILTERED Or AppBase.PDTASK.DELETE)) <> 0 Then Return False
 
                     AppBase.Echoing.Log.Echo(srcArgs.Path.ToString, AppBase.AppendLogArgs.LogType.Status)
                     Dim ParseInfo As New CommandInfo(Nothing) : ParseInfo.Name = srcArgs.Path.NameWithoutExtention.ToString
@@ -197,7 +197,7 @@ Partial Public Class AppBase
                                 Throw New ApplicationException
                         End Select
                     Next
-                    Return (srcArgs.Data.Task And CType(4144, AppBase.PDTASK)) <> 0
+                    Return (srcArgs.Data.Task And (AppBase.PDTASK.ERR_SCANCMD Or AppBase.PDTASK.ERR_SCANCMD_INVALIDEXIT Or AppBase.PDTASK.USERCANCEL)) <> 0
                 End Function
                 Private Function DoEachPresetScan(ByVal srcArgs As ArchiveItemScanArgs, ByVal ParseInf As CommandInfo, ByVal Preset As ArchiveTaskPreset, ByVal IsStopRequested As Logic.Threading.SignalHandler) As EachPresetScanResult
                     ' A preset applies only when the source extension is in its archive extension
@@ -206,7 +206,7 @@ Partial Public Class AppBase
                     Dim ArcConfig = Preset.CompressSetting : If ArcConfig Is Nothing Then ArcConfig = AppBase.DefaultCompressSetting
                     Dim MirrorPath As Logic.FileSystem.Path
                     Try
-                        Dim RenameDefine = New Uri(New Uri(srcArgs.Path.ToString), ParseInf.Parse(Preset.RenamePolicy).ToString.Trim) : MirrorPath = CStr(RenameDefine.LocalPath)
+                        MirrorPath = New Uri(New Uri(srcArgs.Path.ToString), ParseInf.Parse(Preset.RenamePolicy).ToString.Trim).LocalPath
                     Catch ex As Exception
                         MirrorPath = String.Empty
                     End Try
@@ -288,12 +288,12 @@ Partial Public Class AppBase
                     Dim SharingMemoryMappedFile As IO.MemoryMappedFiles.MemoryMappedFile = Nothing
                     Try
                         Try
-                            Dim exit_code As System.Diagnostics.Process = Nothing
+                            Dim Exec As System.Diagnostics.Process = Nothing
                             ' The map name is fixed, so CreateNew fails while another holder of
                             ' that name exists. That failure, like a failed process start, reaches
                             ' the caller through the outer rethrow rather than setting
                             ' IsErrScanCmd.
-                            SharingMemoryMappedFile = IO.MemoryMappedFiles.MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListModeMapName", System.Text.Encoding.Unicode.GetBytes(ScanCommand).Length)
+                            SharingMemoryMappedFile = IO.MemoryMappedFiles.MemoryMappedFile.CreateNew(PipeStarter.SharingMemoryMappedFile.CommandListMapName, System.Text.Encoding.Unicode.GetBytes(ScanCommand).Length)
                             ' The command list is written in full before the helper process is
                             ' started, so it is complete whenever the helper opens the map.
                             Using s As IO.MemoryMappedFiles.MemoryMappedViewStream = SharingMemoryMappedFile.CreateViewStream
@@ -301,9 +301,9 @@ Partial Public Class AppBase
                                     sw.Write(ScanCommand)
                                 End Using
                             End Using
-                            exit_code = New System.Diagnostics.Process
-                            exit_code.StartInfo.FileName = "Hameln.exe" : exit_code.StartInfo.Arguments = String.Format("{0}{1}", "-"c, PipeStarter.ModeArgumentParameterSet(3).Code)
-                            exit_code.Start()
+                            Exec = New System.Diagnostics.Process
+                            Exec.StartInfo.FileName = "Hameln.exe" : Exec.StartInfo.Arguments = String.Format("{0}{1}", "-"c, PipeStarter.ModeArgumentParameterSet(PipeStarter.Mode.ScanCommandList).Code)
+                            Exec.Start()
                             Dim EventObj As System.Threading.Mutex = Nothing
                             Dim MEventObj As System.Threading.Mutex = Nothing
                             Try
@@ -311,10 +311,10 @@ Partial Public Class AppBase
                                 ' The wait also stops once the helper has exited. Nothing then
                                 ' means no output is read and only the exit code decides the
                                 ' result.
-                                MEventObj = Logic.Threading.PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteFlagName", 10, -1, New Logic.Threading.SignalHandler(Function() exit_code.HasExited))
+                                MEventObj = Logic.Threading.PallingWaitMutexExist(PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferWriteCompleteFlagName, 10, -1, New Logic.Threading.SignalHandler(Function() Exec.HasExited))
                                 If MEventObj IsNot Nothing Then
                                     ErrText.Clear()
-                                    Using SharingMemoryMapFile As IO.MemoryMappedFiles.MemoryMappedFile = IO.MemoryMappedFiles.MemoryMappedFile.OpenExisting("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName")
+                                    Using SharingMemoryMapFile As IO.MemoryMappedFiles.MemoryMappedFile = IO.MemoryMappedFiles.MemoryMappedFile.OpenExisting(PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferMapName)
                                         Using s As IO.MemoryMappedFiles.MemoryMappedViewStream = SharingMemoryMapFile.CreateViewStream
                                             Using sr As New StreamReader(s, System.Text.Encoding.Unicode)
                                                 Do
@@ -331,20 +331,20 @@ Partial Public Class AppBase
                                     ' waited on and released, and is released last. Each is
                                     ' cleared to Nothing after disposal so the Finally does not
                                     ' dispose it again.
-                                    EventObj = Logic.Threading.CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteCatchFlagName", -1)
+                                    EventObj = Logic.Threading.CreateOrWaitMutex(PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferWriteCompleteCatchFlagName, -1)
                                     MEventObj.WaitOne() : MEventObj.ReleaseMutex() : MEventObj.Dispose() : MEventObj = Nothing
                                     EventObj.ReleaseMutex() : EventObj.Dispose() : EventObj = Nothing
                                 End If
                                 ' ExitCode can only be read after the process has exited. The
                                 ' console output is logged only after that.
-                                exit_code.WaitForExit()
+                                Exec.WaitForExit()
                                 For Each line In ErrText
                                     AppBase.Echoing.Log.Echo(line, AppBase.AppendLogArgs.LogType.ConsoleOut)
                                 Next
                                 ' A negative code marks an invalid exit, zero passes the item on
                                 ' to the next preset, and any positive code makes this preset
                                 ' claim the item.
-                                Select Case exit_code.ExitCode
+                                Select Case Exec.ExitCode
                                     Case Is < 0
                                         srcArgs.Data.IsErrScanCmdInvalidExit = True : Return EachPresetScanResult.Break
                                     Case 0
@@ -359,7 +359,7 @@ Partial Public Class AppBase
                             Finally
                                 If MEventObj IsNot Nothing Then MEventObj.Dispose()
                                 If EventObj IsNot Nothing Then EventObj.Dispose()
-                                exit_code.Dispose()
+                                Exec.Dispose()
                             End Try
                         Catch ex As Exception
                             Throw

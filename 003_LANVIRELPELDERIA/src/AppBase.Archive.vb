@@ -37,7 +37,6 @@ Partial Public Class AppBase
                     isPathLine = True
                   ElseIf Not isPathLine Then
                     Dim Last As EntryInfo = ret(ret.Count - 1)
-                    Dim tempstr As String
                     ' Groups are: 1 unpacked size, 2 packed size, 3 ratio percent, 4
                     ' day-month-year and time, 5 hex CRC; a non-digit attribute run may stand
                     ' before the date or after the time, or be missing. For
@@ -68,7 +67,6 @@ Partial Public Class AppBase
                       Last.CompressionRatio = CDbl(m.Groups(3).ToString) / 100.0
                       ' Stays Nothing when neither day-first format parses the date text.
                       Last.ModifiedTime = Nothing
-                      tempstr = m.Groups(4).ToString
                       Dim tempDate As DateTime
                       If DateTime.TryParseExact(m.Groups(4).ToString, New String() {"d-M-y H:m", "d-M-yyyy H:m"}, Nothing, DateTimeStyles.None, tempDate) Then
                         Last.ModifiedTime = tempDate
