@@ -292,8 +292,8 @@ Partial Public Class AppBase
       Private Const InformationMsgSep As String = "="
       Private Shared ReadOnly TextInfErrAndStatusMsg As New System.Collections.Generic.Dictionary(Of AppBase.PDTASK, String) From _
 {
-  {AppBase.PDTASK.BIT_ERR_DIRNOTEXISTS, "ファイルが見つかりません"},
-  {AppBase.PDTASK.BIT_HIDDEN_DIR, "スキャンコマンドの解析エラー、または置換できないキーワード"},
+  {AppBase.PDTASK.ERR_FILENOTEXISTS, "ファイルが見つかりません"},
+  {AppBase.PDTASK.ERR_INVALID_CMD, "スキャンコマンドの解析エラー、または置換できないキーワード"},
   {AppBase.PDTASK.ERR_SCANCMD, "スキャンコマンドの実行エラー"},
   {AppBase.PDTASK.ERR_SCANCMD_INVALIDEXIT, "スキャンコマンドの異常終了"},
   {AppBase.PDTASK.DELETE, "削除対象"}
@@ -378,7 +378,7 @@ Partial Public Class AppBase
 
       ''' <summary>
       ''' Rebuilds the file and folder state for Path and returns this same instance, so calls can
-      ''' be chained. Only HIDDEN_DIR, HIDDEN_FILE, BIT_ERR_SCANCMD and BIT_ERR_DIRNOTEXISTS are
+      ''' be chained. Only HIDDEN_DIR, HIDDEN_FILE, ERR_DIRNOTEXISTS and ERR_FILENOTEXISTS are
       ''' recomputed. The delete, filter, user command, check and cancel bits are kept.
       ''' </summary>
       Public Function FileInformationFlush(ByVal Path As Logic.FileSystem.Path) As AppBase.ArchiveItemScanArgs.PayloadData
@@ -393,13 +393,13 @@ Partial Public Class AppBase
         ' These four bits must be cleared before the checks below, because each check only ever
         ' sets its bit. Without this, a file that came back or a folder that was shown again
         ' would stay flagged.
-        Me.m_Task = Me.m_Task And Not AppBase.PDTASK.BIT_ERR_SCANCMD
+        Me.m_Task = Me.m_Task And Not AppBase.PDTASK.ERR_DIRNOTEXISTS
         Me.m_Task = Me.m_Task And Not AppBase.PDTASK.HIDDEN_DIR
-        Me.m_Task = Me.m_Task And Not AppBase.PDTASK.BIT_ERR_DIRNOTEXISTS
+        Me.m_Task = Me.m_Task And Not AppBase.PDTASK.ERR_FILENOTEXISTS
         Me.m_Task = Me.m_Task And Not AppBase.PDTASK.HIDDEN_FILE
 
         Try
-          ' BIT_ERR_SCANCMD is the bit DirExists reads. It is set here when the parent folder is
+          ' ERR_DIRNOTEXISTS is the bit DirExists reads. It is set here when the parent folder is
           ' missing or its attributes cannot be read.
           Dim PathDir As Logic.FileSystem.Path = Path.Parent
           If Not PathDir.DirectoryExists Then
@@ -415,7 +415,7 @@ Partial Public Class AppBase
             End If
           End If
         Catch ex As Exception
-          Me.m_Task = Me.m_Task Or AppBase.PDTASK.BIT_ERR_SCANCMD
+          Me.m_Task = Me.m_Task Or AppBase.PDTASK.ERR_DIRNOTEXISTS
         End Try
         ' DirExists reflects the parent check just made. Unlike the other steps, a DriveInfo
         ' failure is rethrown to the caller, and the flags already updated stay as they are.
@@ -430,7 +430,7 @@ Partial Public Class AppBase
         Try
           ' A failed folder check forces this step into its catch, so a missing folder always
           ' also marks the file as missing.
-          If (Me.m_Task And AppBase.PDTASK.BIT_ERR_SCANCMD) = AppBase.PDTASK.BIT_ERR_SCANCMD OrElse Not Path.FileExists Then
+          If (Me.m_Task And AppBase.PDTASK.ERR_DIRNOTEXISTS) = AppBase.PDTASK.ERR_DIRNOTEXISTS OrElse Not Path.FileExists Then
             Throw New System.ApplicationException
           End If
 
@@ -444,15 +444,15 @@ Partial Public Class AppBase
           End If
 
         Catch ex As Exception
-          ' BIT_ERR_DIRNOTEXISTS is the bit FileExists reads. Any failure while reading file
+          ' ERR_FILENOTEXISTS is the bit FileExists reads. Any failure while reading file
           ' details lands here, even if some fields were already filled.
-          Me.m_Task = Me.m_Task Or AppBase.PDTASK.BIT_ERR_DIRNOTEXISTS
+          Me.m_Task = Me.m_Task Or AppBase.PDTASK.ERR_FILENOTEXISTS
         End Try
         Return Me
       End Function
       Public ReadOnly Property FileExists As Boolean
         Get
-          Return Not ((Me.m_Task And AppBase.PDTASK.BIT_ERR_DIRNOTEXISTS) = AppBase.PDTASK.BIT_ERR_DIRNOTEXISTS)
+          Return Not ((Me.m_Task And AppBase.PDTASK.ERR_FILENOTEXISTS) = AppBase.PDTASK.ERR_FILENOTEXISTS)
         End Get
       End Property
       ''' <remarks>ファイルが見つからないときに false を返す</remarks>
@@ -486,7 +486,7 @@ Partial Public Class AppBase
       End Property
       Public ReadOnly Property DirExists As Boolean
         Get
-          Return Not ((Me.m_Task And AppBase.PDTASK.BIT_ERR_SCANCMD) = AppBase.PDTASK.BIT_ERR_SCANCMD)
+          Return Not ((Me.m_Task And AppBase.PDTASK.ERR_DIRNOTEXISTS) = AppBase.PDTASK.ERR_DIRNOTEXISTS)
         End Get
       End Property
       Public ReadOnly Property DirHidden As Boolean
@@ -599,13 +599,13 @@ Partial Public Class AppBase
       Public Property IsErrInvalidCmd As Boolean
         Set(value As Boolean)
           If value Then
-            Me.m_Task = Me.m_Task Or AppBase.PDTASK.BIT_HIDDEN_DIR
+            Me.m_Task = Me.m_Task Or AppBase.PDTASK.ERR_INVALID_CMD
           Else
-            Me.m_Task = Me.m_Task And Not AppBase.PDTASK.BIT_HIDDEN_DIR
+            Me.m_Task = Me.m_Task And Not AppBase.PDTASK.ERR_INVALID_CMD
           End If
         End Set
         Get
-          Return (Me.m_Task And AppBase.PDTASK.BIT_HIDDEN_DIR) = AppBase.PDTASK.BIT_HIDDEN_DIR
+          Return (Me.m_Task And AppBase.PDTASK.ERR_INVALID_CMD) = AppBase.PDTASK.ERR_INVALID_CMD
         End Get
       End Property
 #End Region
