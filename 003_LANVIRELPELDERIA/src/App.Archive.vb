@@ -195,7 +195,7 @@ Partial Public Class AppBase
                                                     ' runs. It stays open until the Finally after
                                                     ' WaitForExit, because a named map with no open
                                                     ' handle is removed by Windows.
-                                                    MMF = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFile_CommandListModeMapName", System.Text.Encoding.Unicode.GetBytes(CmdList).Length)
+                                                    MMF = MemoryMappedFile.CreateNew(AppBase.PipeStarter.SharingMemoryMappedFile.CommandListMapName, System.Text.Encoding.Unicode.GetBytes(CmdList).Length)
                                                     Using Stream = MMF.CreateViewStream
                                                         Using sw = New IO.StreamWriter(Stream, New System.Text.UnicodeEncoding(False, False))
                                                             sw.Write(CmdList)
@@ -204,7 +204,7 @@ Partial Public Class AppBase
 
                                                     Dim Exec = New Process
                                                     Exec.StartInfo.FileName = "Hameln.exe"
-                                                    Exec.StartInfo.Arguments = String.Format("{0}{1}", "-"c, AppBase.PipeStarter.ModeArgumentParameterSet(2).Code)
+                                                    Exec.StartInfo.Arguments = String.Format("{0}{1}", "-"c, AppBase.PipeStarter.ModeArgumentParameterSet(AppBase.PipeStarter.Mode.ExecCommandList).Code)
                                                     Exec.Start()
 
                                                     Dim OutputBuffer As New List(Of String)
@@ -212,11 +212,11 @@ Partial Public Class AppBase
                                                     Dim WaitHandle As Mutex = Nothing
                                                     Try
                                                         '出力待ち
-                                                        WaitHandle = PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteFlagName", 10, -1, Function() Exec.HasExited)
+                                                        WaitHandle = PallingWaitMutexExist(AppBase.PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferWriteCompleteFlagName, 10, -1, Function() Exec.HasExited)
                                                         '出力読み取り
                                                         If WaitHandle IsNot Nothing Then
                                                             OutputBuffer.Clear()
-                                                            Using OutMap = MemoryMappedFile.OpenExisting("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_MapName")
+                                                            Using OutMap = MemoryMappedFile.OpenExisting(AppBase.PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferMapName)
                                                                 Using OutStream = OutMap.CreateViewStream
                                                                     Using Reader = New IO.StreamReader(OutStream, System.Text.Encoding.Unicode)
                                                                         Do While True
@@ -244,7 +244,7 @@ Partial Public Class AppBase
                                                             End Using
 
                                                             '出力を確認したので子プロセスに返答
-                                                            EventWaitHandle = CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFile_CommandListConsoleBuffer_WriteCompleteCatchFlagName", -1)
+                                                            EventWaitHandle = CreateOrWaitMutex(AppBase.PipeStarter.SharingMemoryMappedFile.CommandListConsoleBufferWriteCompleteCatchFlagName, -1)
 
                                                             WaitHandle.WaitOne()
                                                             WaitHandle.ReleaseMutex()

@@ -466,7 +466,7 @@ Public Class ArchiveInfoPanel
                             Else
                                 pstr.Position = 0
                                 Dim FormerHeader As Byte() = BitConverter.GetBytes(CType(pstr.Length, Int32))
-                                mmfSharePack = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFileMapName", FormerHeader.Length + pstr.Length)
+                                mmfSharePack = MemoryMappedFile.CreateNew(PELDERIA.AppBase.PipeStarter.SharingMemoryMappedFile.MapName, FormerHeader.Length + pstr.Length)
                                 Using nstr As MemoryMappedViewStream = mmfSharePack.CreateViewStream
                                     nstr.Write(FormerHeader, 0, FormerHeader.Length)
                                     pstr.CopyTo(nstr)
@@ -489,7 +489,7 @@ Public Class ArchiveInfoPanel
                     ' The map has a fixed name that the receiving side must open by the same name.
                     ' CreateNew throws if a map of that name still exists, so only one such
                     ' command can be in flight.
-                    mmfSharePack = MemoryMappedFile.CreateNew("PipeStarter_SharingMemoryMappedFileMapName",
+                    mmfSharePack = MemoryMappedFile.CreateNew(PELDERIA.AppBase.PipeStarter.SharingMemoryMappedFile.MapName,
                                                               Encoding.Unicode.GetBytes(ListPath).Length)
                     Using mmfs As MemoryMappedViewStream = mmfSharePack.CreateViewStream
                         ' No byte-order mark, so the text fills the map exactly as sized.
@@ -513,14 +513,14 @@ Public Class ArchiveInfoPanel
 
                 ' This waits for the receiver to create the read-complete mutex and stops waiting
                 ' if the process exits first. A Nothing result skips the handshake.
-                mutSendCompleteFlag = Logic.Threading.PallingWaitMutexExist("PipeStarter_SharingMemoryMappedFileReadCompleteFlagName", 10, -1,
+                mutSendCompleteFlag = Logic.Threading.PallingWaitMutexExist(PELDERIA.AppBase.PipeStarter.SharingMemoryMappedFile.ReadCompleteFlagName, 10, -1,
                                                             Function() mProc.HasExited)
 
                 ' The map is disposed in Finally, so this handshake is what keeps it alive until
                 ' the receiver releases the read-complete flag. The catch flag is taken before
                 ' waiting on the complete flag, and both are released afterwards.
                 If Not mutSendCompleteFlag Is Nothing Then
-                    mutReceiveCheckFlag = Logic.Threading.CreateOrWaitMutex("PipeStarter_SharingMemoryMappedFileReadCompleteCatchFlagName", -1)
+                    mutReceiveCheckFlag = Logic.Threading.CreateOrWaitMutex(PELDERIA.AppBase.PipeStarter.SharingMemoryMappedFile.ReadCompleteCatchFlagName, -1)
                     mutSendCompleteFlag.WaitOne()
                     mutSendCompleteFlag.ReleaseMutex()
                     mutSendCompleteFlag.Dispose()
