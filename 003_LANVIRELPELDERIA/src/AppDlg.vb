@@ -1,11 +1,11 @@
 Imports Logic.FileSystem
 
 Public Class AppDlg
-    Private ReportDialog_ResizeHandler As New Logic.UniqueEvents(Of EventArgs)()
-    Private ReportDialog_BaseSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
-    Private ReportDialog_SampleSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
-    Private ReportDialog_TreeSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
-    Private ReportDialog_LogSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
+    Private AppDlg_ResizeHandler As New Logic.UniqueEvents(Of EventArgs)()
+    Private MainSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
+    Private SampleSplitter_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
+    Private TreeSplitter_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
+    Private LogSplit_SplitterMovedHandler As New Logic.UniqueEvents(Of SplitterEventArgs)
 
 
     Private m_IsShown As Boolean = False
@@ -14,7 +14,7 @@ Public Class AppDlg
 
     ''' <summary>
     ''' Before Shown, the value is only held in m_FirstRegistedAppBase and applied in
-    ''' ReportDialog_Shown. After that, assigning applies it at once, and Nothing is replaced by a
+    ''' AppDlg_Shown. After that, assigning applies it at once, and Nothing is replaced by a
     ''' config loaded from the default configuration path.
     ''' </summary>
     Private Property AppBase() As AppBase
@@ -121,11 +121,11 @@ Public Class AppDlg
         ' Width, Height and the splitter distances would fire Resize and SplitterMoved and write
         ' half-restored values back into the config. They are added again only when a value is
         ' given.
-        ReportDialog_ResizeHandler.Clear()
-        ReportDialog_BaseSplit_SplitterMovedHandler.Clear()
-        ReportDialog_SampleSplit_SplitterMovedHandler.Clear()
-        ReportDialog_TreeSplit_SplitterMovedHandler.Clear()
-        ReportDialog_LogSplit_SplitterMovedHandler.Clear()
+        AppDlg_ResizeHandler.Clear()
+        MainSplit_SplitterMovedHandler.Clear()
+        SampleSplitter_SplitterMovedHandler.Clear()
+        TreeSplitter_SplitterMovedHandler.Clear()
+        LogSplit_SplitterMovedHandler.Clear()
         If Not value Is Nothing Then
             ' A missing work folder falls back to the user application data path.
             If Not value.Config.Locations.WorkFolder.Exists() Then
@@ -153,11 +153,11 @@ Public Class AppDlg
 
                 End With
             End If
-            ReportDialog_ResizeHandler.Add(AddressOf ReportDialog_ResizeImpl)
-            ReportDialog_BaseSplit_SplitterMovedHandler.Add(AddressOf MainSplit_SplitterMovedImpl)
-            ReportDialog_SampleSplit_SplitterMovedHandler.Add(AddressOf SampleSplitter_SplitterMovedImpl)
-            ReportDialog_TreeSplit_SplitterMovedHandler.Add(AddressOf TreeSplitter_SplitterMovedImpl)
-            ReportDialog_LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
+            AppDlg_ResizeHandler.Add(AddressOf AppDlg_ResizeImpl)
+            MainSplit_SplitterMovedHandler.Add(AddressOf MainSplit_SplitterMovedImpl)
+            SampleSplitter_SplitterMovedHandler.Add(AddressOf SampleSplitter_SplitterMovedImpl)
+            TreeSplitter_SplitterMovedHandler.Add(AddressOf TreeSplitter_SplitterMovedImpl)
+            LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
         End If
 
         TreeView1.AppBase = value
@@ -180,13 +180,13 @@ Public Class AppDlg
             Me.Close()
         End If
     End Sub
-    Private Sub ReportDialog_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub AppDlg_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         txtCtxMenuInsertTarget = Nothing
         ' Passing Nothing clears all layout handlers and detaches the config from every panel.
         ApplyAppBase(Nothing)
     End Sub
 
-    Private Sub ReportDialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub AppDlg_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' While the task is still running, this close is cancelled and the task is asked to stop.
         ' Choosing Cancel in the prompt leaves without saving the config. Other close reasons skip
         ' the prompt.
@@ -213,7 +213,7 @@ Public Class AppDlg
         End If
     End Sub
     Private Sub MainSplit_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles MainSplit.SplitterMoved
-        ReportDialog_BaseSplit_SplitterMovedHandler.Invoke(sender, e)
+        MainSplit_SplitterMovedHandler.Invoke(sender, e)
     End Sub
 
     Private Sub SampleSplitter_SplitterMovedImpl(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
@@ -222,7 +222,7 @@ Public Class AppDlg
         End If
     End Sub
     Private Sub SampleSplitter_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles SampleSplitter.SplitterMoved
-        ReportDialog_SampleSplit_SplitterMovedHandler.Invoke(sender, e)
+        SampleSplitter_SplitterMovedHandler.Invoke(sender, e)
     End Sub
 
     Private Sub TreeSplitter_SplitterMovedImpl(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
@@ -231,7 +231,7 @@ Public Class AppDlg
         End If
     End Sub
     Private Sub TreeSplitter_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles TreeSplitter.SplitterMoved
-        ReportDialog_TreeSplit_SplitterMovedHandler.Invoke(sender, e)
+        TreeSplitter_SplitterMovedHandler.Invoke(sender, e)
     End Sub
 
     Private Sub LogSplit_SplitterMovedImpl(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs)
@@ -253,7 +253,7 @@ Public Class AppDlg
             ' The handler is detached while the splitter is moved in code, so this toggle is not
             ' recorded as a user drag. The Finally block reattaches it even if moving the splitter
             ' throws.
-            ReportDialog_LogSplit_SplitterMovedHandler.Remove(AddressOf LogSplit_SplitterMovedImpl)
+            LogSplit_SplitterMovedHandler.Remove(AddressOf LogSplit_SplitterMovedImpl)
             Try
                 If StretchEchoPanel1.Height = StretchEchoPanel1.MinimumSize.Height Then
                     LogSplit.SplitterDistance = Math.Max( _
@@ -275,7 +275,7 @@ Public Class AppDlg
             Catch ex As Exception
                 Throw
             Finally
-                ReportDialog_LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
+                LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
             End Try
         End If
     End Sub
@@ -285,7 +285,7 @@ Public Class AppDlg
         If m_IsShown AndAlso workareaHeight < StretchEchoPanel1.Height + lstFile.Height + LogSplit.SplitterWidth Then
             ' The forced shrink happens when the file list, splitter and log no longer fit in
             ' MainSplit's lower area. It is not stored as the user's log height.
-            ReportDialog_LogSplit_SplitterMovedHandler.Remove(AddressOf LogSplit_SplitterMovedImpl)
+            LogSplit_SplitterMovedHandler.Remove(AddressOf LogSplit_SplitterMovedImpl)
             Try
                 LogSplit.SuspendLayout()
                 LogSplit.SplitterDistance = Math.Max( _
@@ -298,16 +298,16 @@ Public Class AppDlg
             Catch ex As Exception
                 Throw
             Finally
-                If AppBase IsNot Nothing Then ReportDialog_LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
+                If AppBase IsNot Nothing Then LogSplit_SplitterMovedHandler.Add(AddressOf LogSplit_SplitterMovedImpl)
             End Try
         End If
 
     End Sub
     Private Sub LogSplit_SplitterMoved(ByVal sender As Object, ByVal e As System.Windows.Forms.SplitterEventArgs) Handles LogSplit.SplitterMoved
-        ReportDialog_LogSplit_SplitterMovedHandler.Invoke(sender, e)
+        LogSplit_SplitterMovedHandler.Invoke(sender, e)
     End Sub
 
-    Private Sub ReportDialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub AppDlg_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' The minimum sizes are set before the stored layout is applied. MainSplit's lower panel
         ' is kept tall enough for both LogSplit panels at their minimum plus its splitter.
         TreeSplitter.Panel1MinSize = TreeView1.MinimumSize.Width
@@ -326,16 +326,16 @@ Public Class AppDlg
         Me.AppBase.Echoing.Log.Echo("キャンセル中...", AppBase.AppendLogArgs.LogType.Log)
     End Sub
 
-    Private Sub ReportDialog_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub AppDlg_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.Modifiers = Keys.None And e.KeyCode = Keys.Escape Then
         End If
 
     End Sub
 
-    Private Sub ReportDialog_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        ReportDialog_ResizeHandler.Invoke(sender, e)
+    Private Sub AppDlg_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        AppDlg_ResizeHandler.Invoke(sender, e)
     End Sub
-    Private Sub ReportDialog_ResizeImpl(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AppDlg_ResizeImpl(ByVal sender As Object, ByVal e As EventArgs)
         If WindowState = Windows.Forms.FormWindowState.Normal Or WindowState = Windows.Forms.FormWindowState.Maximized Then
             SyncLock AppBase
                 With AppBase.Config.WindowSize(WindowState)

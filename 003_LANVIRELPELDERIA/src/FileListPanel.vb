@@ -116,7 +116,7 @@ Public Class FileListPanel : Implements IAppBase
     ''' <param name="sender">イベント発生オブジェクト</param>
     ''' <param name="e">イベント引数</param>
     ''' <remarks>[DateTime : 2015/01/27(火) 23:16:06]</remarks>
-    Private Sub ReportDialogFileList_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub FileListPanel_Load(sender As Object, e As EventArgs) Handles Me.Load
         '■リスト図の列インデックス保持
         Me.idxColPlan = lstFile.Columns("colPlan").Index
         Me.idxColPresetName = lstFile.Columns("colPresetName").Index
@@ -765,7 +765,7 @@ Public Class FileListPanel : Implements IAppBase
 
 #Region "ファイルリストフィールドの調整"
     ''' <summary>
-    ''' 行の高さ設定
+    ''' ダブルクリックされた書庫の情報を更新し、エントリーを列挙する
     ''' </summary>
     ''' <param name="sender">イベント発生オブジェクト</param>
     ''' <param name="e">イベント引数</param>
