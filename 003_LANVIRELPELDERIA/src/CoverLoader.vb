@@ -54,12 +54,12 @@ Partial Public Class CoverLoader
         If Me.InvokeRequired Then
             Me.Invoke(New Logic.Echoes(Of AppBase.ArchiveItemEntrySelectedArgs).Handler(AddressOf Me.ArchiveItemEntrySelected), e)
         Else
-            Dim ArchiveExtentions = New Logic.FileSystem.Extention.Collection(Logic.Graphics.GDIPlusExtentions)
+            Dim ImageExtentions = New Logic.FileSystem.Extention.Collection(Logic.Graphics.GDIPlusExtentions)
             Dim imgext = New Logic.FileSystem.Path(e.EntryPath).Extention
 
             ' Only entries of the selected archive with a GDI+ image extension are loaded.
             If (CurrentPath = e.ArchivePath) _
-                And (ArchiveExtentions.Contains(imgext)) Then
+                And (ImageExtentions.Contains(imgext)) Then
                 Dim Pair = CurrentBuffer.TryItem(e.EntryPath)
 
                 If Pair Is Nothing Then

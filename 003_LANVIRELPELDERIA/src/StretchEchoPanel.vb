@@ -56,21 +56,21 @@ Partial Public Class StretchEchoPanel
                 End With
             End If
 
-            Dim FilteredOut As New List(Of String)
+            Dim ShownTypes As New List(Of String)
             Dim LogTypes() As AppBase.AppendLogArgs.LogType = [Enum].GetValues(GetType(AppBase.AppendLogArgs.LogType))
             For Each k As AppBase.AppendLogArgs.LogType In LogTypes
                 ' A type with no stored setting counts as checked, and checked types make up the
                 ' filter list.
                 If If(Me.AppBase.Config.LogFilter(k), True) Then
-                    FilteredOut.Add("Type = '" & k.ToString & "'")
+                    ShownTypes.Add("Type = '" & k.ToString & "'")
                 End If
             Next
             Dim LogFilterString As String = Nothing
             ' When all types or no types are checked, the filter stays Nothing and every row is
             ' shown. Example: with two of three types checked, the filter is "Type = 'X' OR Type =
             ' 'Y'".
-            If 0 < FilteredOut.Count And Not FilteredOut.Count = LogTypes.Length Then
-                LogFilterString = String.Join(" OR ", FilteredOut)
+            If 0 < ShownTypes.Count And Not ShownTypes.Count = LogTypes.Length Then
+                LogFilterString = String.Join(" OR ", ShownTypes)
             End If
             ' The filter is assigned only when it changes, which avoids resetting the bound list
             ' for nothing.
@@ -373,16 +373,16 @@ Partial Public Class StretchEchoPanel
                 If Me.Tag IsNot Nothing AndAlso TypeOf (Me.Tag) Is AppBase.AppendLogArgs.LogType Then
                     Me.AppBase.Config.LogFilter(Me.Tag) = Me.Checked
 
-                    Dim FilteredOut As New List(Of String)
+                    Dim ShownTypes As New List(Of String)
                     Dim LogTypes() As AppBase.AppendLogArgs.LogType = [Enum].GetValues(GetType(AppBase.AppendLogArgs.LogType))
                     For Each k As AppBase.AppendLogArgs.LogType In LogTypes
                         If If(Me.AppBase.Config.LogFilter(k), True) Then
-                            FilteredOut.Add("Type = '" & k.ToString & "'")
+                            ShownTypes.Add("Type = '" & k.ToString & "'")
                         End If
                     Next
                     Dim LogFilterString As String = Nothing
-                    If 0 < FilteredOut.Count And Not FilteredOut.Count = LogTypes.Length Then
-                        LogFilterString = String.Join(" OR ", FilteredOut)
+                    If 0 < ShownTypes.Count And Not ShownTypes.Count = LogTypes.Length Then
+                        LogFilterString = String.Join(" OR ", ShownTypes)
                     End If
                     If Not String.Equals(BindingSource.Filter, LogFilterString) Then
                         BindingSource.Filter = LogFilterString
