@@ -12,8 +12,8 @@ Public Class ConfigImagingPanel
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
 
-        PermitPercent.Minimum = 3
-        PermitPercent.Maximum = 200
+        PermitPercent.Minimum = AppBase.ImagingOptionConfig.PermitPercentMin
+        PermitPercent.Maximum = AppBase.ImagingOptionConfig.PermitPercentMax
     End Sub
 
     Private m_AppBase As AppBase

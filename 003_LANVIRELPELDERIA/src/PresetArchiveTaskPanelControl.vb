@@ -53,8 +53,8 @@ Public Class PresetArchiveTaskPanelControl
                 ' is shown with a prefix.
                 If (AppBase IsNot Nothing) AndAlso (AppBase.DefaultCompressSetting.SelectedExt IsNot Nothing) Then CompressSetting.Text = "デフォルト設定 " & AppBase.DefaultCompressSetting.SelectedExt.TextInformation
             Else
-                IsExtZip.Checked = CurrentPreset.ArchiveExtentionList.Contains(CType("zip", Logic.FileSystem.Extention))
-                IsExtRar.Checked = CurrentPreset.ArchiveExtentionList.Contains(CType("rar", Logic.FileSystem.Extention))
+                IsExtZip.Checked = CurrentPreset.ArchiveExtentionList.Contains(CType(AppBase.Archive.ZipOptionConfig.EXT, Logic.FileSystem.Extention))
+                IsExtRar.Checked = CurrentPreset.ArchiveExtentionList.Contains(CType(AppBase.Archive.RarOptionConfig.EXT, Logic.FileSystem.Extention))
                 UserCmd.Text = CurrentPreset.UserCmd
                 ScanCmd.Text = CurrentPreset.ScanCmd
                 IsExtract.Checked = CurrentPreset.IsExtract
