@@ -31,8 +31,8 @@ Public MustInherit Class CustomContextMenu : Inherits ContextMenuStrip
     Private Class ItemInsertingInTextBox : Inherits ToolStripMenuItem
 
         Public Sub New(Text As String, InsertText As String)
-            MyBase.New(New String(Text))
-            Me.Tag = New String(InsertText)
+            MyBase.New(Text)
+            Me.Tag = InsertText
         End Sub
 
         Protected Overrides Sub OnClick(e As EventArgs)

@@ -126,10 +126,10 @@ Public Class NumericTextBox
     ''' Value, Unit を元にテキストボックスを更新する
     ''' </summary>
     Private Sub InnerTextBox_Flush()
-        ' selectedAllText is true when the caret starts at the end of the old text; the caret is
+        ' caretAtEnd is true when the caret starts at the end of the old text; the caret is
         ' then kept at the end of the rewritten text.
         Dim selectionStart As Integer, selectionLength As Integer,
-            selectedAllText As Boolean = InnerTextBox.SelectionStart = InnerTextBox.Text.Length
+            caretAtEnd As Boolean = InnerTextBox.SelectionStart = InnerTextBox.Text.Length
         selectionStart = InnerTextBox.SelectionStart
         selectionLength = InnerTextBox.SelectionLength
 
@@ -141,7 +141,7 @@ Public Class NumericTextBox
 
         ' A start beyond the new text moves the caret to the end; otherwise the selection is cut
         ' to fit, e.g. start 3, length 5 in "12 kg" gives length 2.
-        If selectedAllText Or InnerTextBox.Text.Length < selectionStart Then
+        If caretAtEnd Or InnerTextBox.Text.Length < selectionStart Then
             InnerTextBox.SelectionStart = InnerTextBox.Text.Length
             InnerTextBox.SelectionLength = 0
         Else

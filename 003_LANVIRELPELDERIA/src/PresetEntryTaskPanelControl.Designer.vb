@@ -32,7 +32,7 @@ Partial Class PresetEntryTaskPanelControl
         Me.PipeItem = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.MirrorDel_lbl = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.IsMultiSelect = New System.Windows.Forms.CheckBox()
         Me.EntryCmdNegativeExtFilter = New System.Windows.Forms.TextBox()
@@ -98,7 +98,7 @@ Partial Class PresetEntryTaskPanelControl
         Me.TableLayoutPanel4.Controls.Add(Me.PipeItem, 1, 4)
         Me.TableLayoutPanel4.Controls.Add(Me.Label2, 0, 4)
         Me.TableLayoutPanel4.Controls.Add(Me.Label3, 0, 1)
-        Me.TableLayoutPanel4.Controls.Add(Me.MirrorDel_lbl, 0, 0)
+        Me.TableLayoutPanel4.Controls.Add(Me.Label5, 0, 0)
         Me.TableLayoutPanel4.Controls.Add(Me.Label4, 0, 2)
         Me.TableLayoutPanel4.Controls.Add(Me.IsMultiSelect, 1, 2)
         Me.TableLayoutPanel4.Controls.Add(Me.EntryCmdNegativeExtFilter, 1, 1)
@@ -177,19 +177,19 @@ Partial Class PresetEntryTaskPanelControl
         Me.Label3.Text = "非対応拡張子リスト"
         Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
-        'MirrorDel_lbl
+        'Label5
         '
-        Me.MirrorDel_lbl.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.MirrorDel_lbl.AutoSize = True
-        Me.MirrorDel_lbl.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.MirrorDel_lbl.Location = New System.Drawing.Point(3, 6)
-        Me.MirrorDel_lbl.Margin = New System.Windows.Forms.Padding(3, 2, 0, 3)
-        Me.MirrorDel_lbl.Name = "MirrorDel_lbl"
-        Me.MirrorDel_lbl.Padding = New System.Windows.Forms.Padding(0, 0, 3, 0)
-        Me.MirrorDel_lbl.Size = New System.Drawing.Size(92, 12)
-        Me.MirrorDel_lbl.TabIndex = 0
-        Me.MirrorDel_lbl.Text = "対応拡張子リスト"
-        Me.MirrorDel_lbl.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.Label5.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.Label5.Location = New System.Drawing.Point(3, 6)
+        Me.Label5.Margin = New System.Windows.Forms.Padding(3, 2, 0, 3)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Padding = New System.Windows.Forms.Padding(0, 0, 3, 0)
+        Me.Label5.Size = New System.Drawing.Size(92, 12)
+        Me.Label5.TabIndex = 0
+        Me.Label5.Text = "対応拡張子リスト"
+        Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label4
         '
@@ -252,7 +252,7 @@ Partial Class PresetEntryTaskPanelControl
     Friend WithEvents PipeItem As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Private WithEvents Label3 As System.Windows.Forms.Label
-    Private WithEvents MirrorDel_lbl As System.Windows.Forms.Label
+    Private WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Private WithEvents IsMultiSelect As System.Windows.Forms.CheckBox
     Private WithEvents EntryCmdNegativeExtFilter As System.Windows.Forms.TextBox
