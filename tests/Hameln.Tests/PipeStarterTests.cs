@@ -31,7 +31,7 @@ namespace Hameln.Tests
             using (var sw = new StreamWriter(map.CreateViewStream(), Encoding.Unicode)) sw.Write(text);
         }
 
-        /// <summary>The side of App.Archive.vb (-e) and AppBase.3.vb (-c).</summary>
+        /// <summary>The side of AppBase.Tasks.vb (-e) and AppBase.ScanTask.vb (-c).</summary>
         static int RunList(AppBase.PipeStarter.Mode mode, List<string> output, params string[] cmds)
         {
             string list = string.Join("", Array.ConvertAll(cmds, c => c + "\0" + NL));
