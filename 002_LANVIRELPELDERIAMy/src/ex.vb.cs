@@ -1,77 +1,36 @@
 using System;
-using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using static Logic.CommandlineParser.Arguments;
 using System.IO;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Runtime.CompilerServices;
-
-namespace LANVIREL.PELDERIA.My
-{
-
-    [global::System.CodeDom.Compiler.GeneratedCode("MyTemplate", "10.0.0.0")]
-    [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
-    internal class MyApplication : global::Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase
-    {
-        public MyApplication()
-        {
-        }
-    }
-}
-
-namespace LANVIREL.PELDERIA.My
-{
-    [global::System.CodeDom.Compiler.GeneratedCode("MyTemplate", "10.0.0.0")]
-    [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
-    internal class MyComputer : global::Microsoft.VisualBasic.Devices.Computer
-    {
-        [global::System.Diagnostics.DebuggerHidden]
-        [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
-        public MyComputer()
-        {
-        }
-    }
-}
 
 namespace LANVIREL.PELDERIA
 {
-    [global::Microsoft.VisualBasic.CompilerServices.StandardModule]
-    internal sealed class MainModule
+    internal static class MainModule
     {
-        static MainModule()
-        {
-            // Options with arity 1 take one value; dbg is a bare flag.
-            CommandlineParameterSet = (SplitInfo)new NamedParameterInfo[5] { new NamedParameterInfo('r', "rar", 1), new NamedParameterInfo('h', new string[] { "lh", "limitheight" }, 1), new NamedParameterInfo('w', new string[] { "lw", "limitwidth" }, 1), new NamedParameterInfo('c', new string[] { "ct", "count" }, 1), new NamedParameterInfo('d', "dbg", 0) };
-            // -1 in a limit means "not given".
-            ctSampling = 10;
-            isDebug = false;
-            nLimitHeight = -1;
-            nLimitWidth = -1;
-            strRarPath = "";
-            strArcPath = "";
-        }
+        // Options with arity 1 take one value; dbg is a bare flag.
+        private static readonly SplitInfo CommandlineParameterSet = new NamedParameterInfo[] { new NamedParameterInfo('r', "rar", 1), new NamedParameterInfo('h', new string[] { "lh", "limitheight" }, 1), new NamedParameterInfo('w', new string[] { "lw", "limitwidth" }, 1), new NamedParameterInfo('c', new string[] { "ct", "count" }, 1), new NamedParameterInfo('d', "dbg", 0) };
 
-        private static readonly global::Logic.CommandlineParser.Arguments.SplitInfo CommandlineParameterSet;
+        private static int ctSampling = 10;
 
-        private static int ctSampling;
+        private static bool isDebug = false;
 
-        private static bool isDebug;
+        // -1 in a limit means "not given".
+        private static int nLimitHeight = -1;
 
-        private static int nLimitHeight;
+        private static int nLimitWidth = -1;
 
-        private static int nLimitWidth;
+        private static string strRarPath = "";
 
-        private static string strRarPath;
-
-        private static string strArcPath;
+        private static string strArcPath = "";
 
         [STAThread()]
         public static int Main(string[] aryCmdArgs)
         {
             try
             {
-                var cmdp = new Logic.CommandlineParser.Arguments.Parameter.Collection(CommandlineParameterSet, aryCmdArgs);
+                var cmdp = new Parameter.Collection(CommandlineParameterSet, aryCmdArgs);
                 if (0 < cmdp['r'].Params.Count)
                 {
                     strRarPath = cmdp['r'].Params[0];
@@ -112,7 +71,7 @@ namespace LANVIREL.PELDERIA
                     }
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
                 // Any parse error, such as a non-numeric -h, -w or -c value, ends here before any
                 // archive is opened.
@@ -129,9 +88,7 @@ namespace LANVIREL.PELDERIA
             // Set before any listing or extraction call on the archive process.
             AppBase.Archive.RarOptionConfig.RarPath = strRarPath;
 
-            string strExt = new Logic.FileSystem.Path(strArcPath).Extention.ToString();
-
-            var ret = default(int);
+            int ret;
             if (arch is null)
             {
                 ret = -114;
@@ -160,7 +117,7 @@ namespace LANVIREL.PELDERIA
                         var lstImg = new List<Size>(aryEntries.Length);
                         foreach (var strEntry in aryEntries)
                         {
-                            System.IO.MemoryStream s = null;
+                            MemoryStream s = null;
                             var ret2 = arch.Extract(ref s, strEntry, strArcPath);
                             switch (ret2)
                             {
@@ -196,16 +153,12 @@ namespace LANVIREL.PELDERIA
 
                         if (0 < lstImg.Count)
                         {
-                            int[] aryIW = new int[lstImg.Count - 1 + 1];
-                            int[] aryIH = new int[lstImg.Count - 1 + 1];
+                            int[] aryIW = new int[lstImg.Count];
+                            int[] aryIH = new int[lstImg.Count];
+                            for (int i = 0; i < lstImg.Count; i++)
                             {
-                                var withBlock = lstImg;
-                                int loopTo = withBlock.Count - 1;
-                                for (int i = 0; i <= loopTo; i++)
-                                {
-                                    aryIW[i] = withBlock[i].Width;
-                                    aryIH[i] = withBlock[i].Height;
-                                }
+                                aryIW[i] = lstImg[i].Width;
+                                aryIH[i] = lstImg[i].Height;
                             }
 
                             var sW = new Logic.Math.Statistics.AutoHistogram<int>(aryIW);
@@ -233,9 +186,9 @@ namespace LANVIREL.PELDERIA
 
                             Console.Out.WriteLine("ModeAverage : " + "(" + size.Width + "x" + size.Height + ")");
                             // 判定
-                            if (0 <= nLimitHeight & nLimitHeight <= size.Height)
+                            if (0 <= nLimitHeight && nLimitHeight <= size.Height)
                                 ret = 1;
-                            if (0 <= nLimitWidth & nLimitWidth <= size.Width)
+                            if (0 <= nLimitWidth && nLimitWidth <= size.Width)
                                 ret = 1;
                         }
                         else
@@ -250,7 +203,7 @@ namespace LANVIREL.PELDERIA
 
             // Any ret other than success, including 1 from the limit check, is cast to RESULT to
             // look up its message.
-            Console.Out.WriteLine("(" + ret + ") " + RuntimeHelpers.GetObjectValue(Interaction.IIf(ret == (int)AppBase.RESULT.OK, "Target File", AppBase.ResultMessage((AppBase.RESULT)ret))));
+            Console.Out.WriteLine("(" + ret + ") " + (ret == (int)AppBase.RESULT.OK ? "Target File" : AppBase.ResultMessage((AppBase.RESULT)ret)));
             return ret;
         }
 
@@ -272,7 +225,7 @@ namespace LANVIREL.PELDERIA
                     size.Height = img.Height;
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
                 size = default;
             }
