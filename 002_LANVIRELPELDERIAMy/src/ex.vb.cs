@@ -75,12 +75,12 @@ namespace LANVIREL.PELDERIA
             {
                 // Any parse error, such as a non-numeric -h, -w or -c value, ends here before any
                 // archive is opened.
-                return -113;
+                return (int)AppBase.RESULT.INVALID_BOOT_OPTION;
             }
 
             var cfg = AppBase.ArchiveOptionConfigCollection.ArchiveOptionConfig(strArcPath);
             if (cfg is null)
-                return -114;
+                return (int)AppBase.RESULT.INVALID_FILE_EXT;
             var arch = cfg.CreateProcess();
 
             // keyは拡張子で検索する
@@ -91,7 +91,7 @@ namespace LANVIREL.PELDERIA
             int ret;
             if (arch is null)
             {
-                ret = -114;
+                ret = (int)AppBase.RESULT.INVALID_FILE_EXT;
             }
             else
             {
