@@ -98,11 +98,13 @@ Partial Public Class AppBase
                     End If
                 Catch bcrc_ex As Ionic.Zip.BadCrcException
                     result = RESULT.ARCHIVE_CRC_ERR
+                Catch zl_ex As Ionic.Zlib.ZlibException
+                    result = RESULT.ARCHIVE_CRC_ERR
                 Catch bp_ex As Ionic.Zip.BadPasswordException
                     result = RESULT.ARCHIVE_PASSWORD_MISSMATCH
                 Catch ex As Exception
-                    ' Only CRC and password failures become result codes. Every other exception
-                    ' reaches the caller.
+                    ' Only CRC, broken compressed data and password failures become result codes.
+                    ' Every other exception reaches the caller.
                     Throw
                 Finally
                     If stream IsNot Nothing Then stream.Close()
@@ -128,6 +130,8 @@ Partial Public Class AppBase
                     AddHandler zipFile.ExtractProgress, AddressOf ExtractProgressEcho
                     zipFile.ExtractAll(DestDir.ToString, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
                 Catch ex As Ionic.Zip.BadCrcException
+                    result = RESULT.ARCHIVE_CRC_ERR
+                Catch ex As Ionic.Zlib.ZlibException
                     result = RESULT.ARCHIVE_CRC_ERR
                 Catch ex As Ionic.Zip.BadPasswordException
                     result = RESULT.ARCHIVE_PASSWORD_MISSMATCH
@@ -166,13 +170,16 @@ Partial Public Class AppBase
 
                 Catch bcrc_ex As Ionic.Zip.BadCrcException
                     result = RESULT.ARCHIVE_CRC_ERR
+                Catch zl_ex As Ionic.Zlib.ZlibException
+                    result = RESULT.ARCHIVE_CRC_ERR
                 Catch bp_ex As Ionic.Zip.BadPasswordException
                     result = RESULT.ARCHIVE_PASSWORD_MISSMATCH
                 Catch ex As Exception
                     Throw
                 Finally
                     If zipFile IsNot Nothing Then zipFile.Dispose()
-                    ' A CRC or password failure closes and drops the partially written buffer.
+                    ' A CRC, broken compressed data or password failure closes and drops the
+                    ' partially written buffer.
                     If result <> RESULT.OK AndAlso DestBuf IsNot Nothing Then
                         DestBuf.Close()
                         DestBuf = Nothing

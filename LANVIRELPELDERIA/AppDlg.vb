@@ -110,7 +110,7 @@ Public Class AppDlg
 
         If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
             If Not AppBase.Config.ExportableGroup.ExportToXml(sfd.FileName) Then
-                MsgBox(AppBase.ResultMessage("ExportFileCreateFailed"))
+                MsgBox(AppBase.ResultMessage(AppBase.RESULT.CONFIG_SAVE_ERR))
             End If
         End If
 

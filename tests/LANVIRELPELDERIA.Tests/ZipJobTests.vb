@@ -132,14 +132,24 @@ Public Class ZipJobTests
 		Dim bytes = IO.File.ReadAllBytes(bad)
 		bytes(Global.System.Text.Encoding.ASCII.GetString(bytes).IndexOf("page text") + 3) = AscW("X"c)
 		IO.File.WriteAllBytes(bad, bytes)
+		' Deflated, with the first block of its data given the invalid block type 3.
+		Dim broken = P("broken.zip")
+		Using z As New ZipFile
+			z.AddEntry("a.txt", Words)
+			z.Save(broken)
+		End Using
+		bytes = IO.File.ReadAllBytes(broken)
+		bytes(30 + BitConverter.ToUInt16(bytes, 26) + BitConverter.ToUInt16(bytes, 28)) = 7
+		IO.File.WriteAllBytes(broken, bytes)
 
 		Assert.True(App.MainTask.CrcCheck({good}.ToList().AsReadOnly()))
 		WaitWork()
 		Assert.Contains("crc check complete (1 files)", Logs)
-		Assert.True(App.MainTask.CrcCheck({good, bad}.ToList().AsReadOnly()))
+		Assert.True(App.MainTask.CrcCheck({good, bad, broken}.ToList().AsReadOnly()))
 		WaitWork()
 		Assert.Contains(AppBase.ResultMessage(RESULT.ARCHIVE_CRC_ERR) & " " & bad, Logs)
-		Assert.Contains("crc check error (1 files error)", Logs)
+		Assert.Contains(AppBase.ResultMessage(RESULT.ARCHIVE_CRC_ERR) & " " & broken, Logs)
+		Assert.Contains("crc check error (2 files error)", Logs)
 	End Sub
 
 	<Theory>
